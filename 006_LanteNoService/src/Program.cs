@@ -33,7 +33,7 @@ namespace LanteNoService
                     // banner is still written.
                     try
                     {
-                        LanteNoDll.SuiteEntrepriseManager.ExecuteSync(mode);
+                        SuiteEntrepriseManager.ExecuteSync(mode);
                     }
                     catch (System.Exception ex)
                     {
@@ -60,7 +60,7 @@ namespace LanteNoService
             {
                 // Clears the desktop notification in both task and service mode, even after an
                 // error.
-                LanteNoDll.SuiteEntrepriseManager.RemoveDesktopNotification();
+                SuiteEntrepriseManager.RemoveDesktopNotification();
             }
         }
     }
