@@ -18,7 +18,6 @@ using Microsoft.Win32;
 using Microsoft.Win32.TaskScheduler;
 using Newtonsoft.Json;
 using Newtonsoft.Json.Linq;
-using SevenZip;
 using LanteNoDll;
 using LanteNoDll.Models;
 
