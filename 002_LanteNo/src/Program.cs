@@ -376,7 +376,7 @@ namespace LanteNo
 
                     try
                     {
-                        string zipPath = files.First();
+                        string zipPath = files.OrderBy(f => f, StringComparer.Ordinal).First();
                         MyLogger.Info("Reading all file " + zipPath);
                         byte[] zipBytes = File.ReadAllBytes(zipPath);
 
@@ -603,14 +603,14 @@ namespace LanteNo
                 int length = 0;
 
                 byte[] bytes = new byte[4];
-                stdin.Read(bytes, 0, 4);
+                ReadAll(stdin, bytes);
                 length = BitConverter.ToInt32(bytes, 0);
 
                 MyLogger.Info("Data length to read: " + length);
                 string input = string.Empty;
 
                 bytes = new byte[length];
-                stdin.Read(bytes, 0, length);
+                ReadAll(stdin, bytes);
 
                 MyLogger.Info("Converting data...");
                 input += Encoding.Default.GetString(bytes);
@@ -628,6 +628,12 @@ namespace LanteNo
                 MyLogger.Info("Reading done!");
             }
             return new JObject();
+        }
+
+        // A pipe hands a large message over in pieces: read until all bytes are in (or the input ends).
+        private static void ReadAll(Stream stdin, byte[] bytes)
+        {
+            for (int n = 0, r; n < bytes.Length && (r = stdin.Read(bytes, n, bytes.Length - n)) > 0; n += r) { }
         }
 
         private static void TestRead()
@@ -713,7 +719,7 @@ namespace LanteNo
             try
             {
                 DicoNomFichierCheminsFichiers = new Dictionary<String, List<String>>();
-                String filePathToRead = @"C:\Users\Public\LanteNo\PathFiles.txt";
+                String filePathToRead = Path.Combine(baseDir, "PathFiles.txt");
 
                 if (!File.Exists(filePathToRead))
                     return;

@@ -169,7 +169,7 @@ namespace LanteNo
                     labelInfo.Text = @"Traitement fichier :" + fichier;
                     string typeFichier = Path.GetExtension(fichier).Replace(".", "").ToUpper();
                     typeFichier = typeFichier.Replace("EXT", "REL");
-                    foreach (Models.InfoFolderRetour infoFolder in GlobalSettings.foldersRetour)
+                    foreach (LanteNoDll.Models.InfoFolderRetour infoFolder in GlobalSettings.foldersRetour)
                     {
                         // On recopie si le type du fichier (REL ou AGRE) correspond a celui configuré dans les fichierRetour ou si le parametrage dans folderRetour est TOUS 
                         if (infoFolder.TypeFichierShort.Equals("TOUS") || infoFolder.TypeFichierShort.Equals(typeFichier))

@@ -1,5 +1,6 @@
 using System;
 using System.IO;
+using System.Linq;
 using System.Text;
 using System.Threading.Tasks;
 using System.Windows.Forms;
@@ -211,6 +212,8 @@ namespace LanteNo
                     // The last argument sets the split size passed to the helper. Only this call
                     // produces the archive; the loop above updates the display and the log.
                     SevenZipHelper.CreateSplitZip(zipPath, filesToZip.ToArray(), 600);
+                    // PathFiles.txt maps each name in the zip back to its paths, for the transfer_* commands.
+                    File.WriteAllText(Path.Combine(Program.baseDir, "PathFiles.txt"), Newtonsoft.Json.JsonConvert.SerializeObject(filesToZip.GroupBy(f => Path.GetFileName(f)).ToDictionary(g => g.Key, g => g.ToList())));
 
                     MyLogger.Info("ZIP terminé.", false);
                     labelProgressBar.Text = "Fichier ZIP multi-part créé avec succès.";
@@ -508,10 +511,10 @@ namespace LanteNo
             var folder = isImported ? "Factures TRAITEES" : "Factures en ERREUR";
 
             // check if directory exists
-            if (!Directory.Exists(Path.GetDirectoryName(filePath + "\\" + folder + "\\")))
-                Directory.CreateDirectory(Path.GetDirectoryName(filePath + "\\" + folder + "\\"));
+            if (!Directory.Exists(Path.Combine(filePath, folder)))
+                Directory.CreateDirectory(Path.Combine(filePath, folder));
 
-            return filePath + "\\" + folder + "\\" + fileName;
+            return Path.Combine(filePath, folder, fileName);
         }
 
         private static string AddDateTimeToFilenameWithPath(string fullFilePath)
@@ -522,7 +525,7 @@ namespace LanteNo
 
             // Example: "C:\in\a.pdf" becomes "C:\in\a_2024-01-31_14-05-09.pdf". The date goes
             // before the extension so the file type stays the same.
-            return string.Format("{0}\\{1}_{2:yyyy-MM-dd_HH-mm-ss}{3}", filePath, fileNameWithoutExt, System.DateTime.Now, fileExtension);
+            return Path.Combine(filePath, string.Format("{0}_{1:yyyy-MM-dd_HH-mm-ss}{2}", fileNameWithoutExt, System.DateTime.Now, fileExtension));
         }
 
 
