@@ -276,7 +276,7 @@ Public Class Form1
 
         ' Charger les logs
 
-        Dim path As String = IO.Path.Combine(Application.StartupPath, "log\\logScriptPostTeletrans.txt")
+        Dim path As String = IO.Path.Combine(Application.StartupPath, "log", "logScriptPostTeletrans.txt")
         If IO.File.Exists(path) Then
             ' ChargerForm_Divers has no Try of its own. An error reading the log lands in
             ' ChargerForm's Catch and skips every setting loaded after this call.
@@ -316,9 +316,9 @@ Public Class Form1
 
     Private Sub Button1_Click(sender As Object, e As EventArgs)
         ' Affichage de l'aide
-        Dim path As String = IO.Path.Combine(Application.StartupPath, "log\\logScriptPostTeletrans.txt")
+        Dim path As String = IO.Path.Combine(Application.StartupPath, "log", "logScriptPostTeletrans.txt")
         If IO.File.Exists(path) Then
-            System.Diagnostics.Process.Start("log\\logScriptPostTeletrans.txt")
+            System.Diagnostics.Process.Start(IO.Path.Combine("log", "logScriptPostTeletrans.txt"))
         End If
     End Sub
 
@@ -560,7 +560,7 @@ Public Class Form1
                 End If
 
                 ' Liste des actions
-                If Perso_dgv.Columns.GetColumnCount(DataGridViewElementStates.None) = 0 Then
+                If Perso_dgv.Columns.Count = 0 Then
                     Dim colTempPriorite As New DataGridViewColumn
                     colTempPriorite.Name = "Priorité"
                     colTempPriorite.HeaderText = "Priorité"

@@ -15,7 +15,7 @@ Imports System.Xml.XPath
 Public Module General
     Public separatorFolders As String = "|"
 
-    Public CheminCompletFichierLog As String = Path.Combine(Application.StartupPath, "log\\logScriptPostTeletrans.txt")
+    Public CheminCompletFichierLog As String = Path.Combine(Application.StartupPath, "log", "logScriptPostTeletrans.txt")
 
 #Region "Enum"
     ''' <summary>
@@ -906,7 +906,7 @@ Public Module General
                 AddLog("Nombre d'extraits = " & nbExtraits & " => Découpage XML non nécessaire")
                 Dim lines() As String = File.ReadAllLines(FileName)
                 For Each l In lines
-                    AddToDictionary(dicFichiers, strNomFichierSansExtension & ExtensionFichierDecoupe, l)
+                    AddToDictionary(dicFichiers, Path.Combine(Path.GetDirectoryName(FileName), strNomFichierSansExtension & ExtensionFichierDecoupe), l)
                 Next
                 Exit Sub
             End If
@@ -1526,6 +1526,8 @@ Public Module General
                 MyLog.Info($"Nouveau fichier : {NEW_CheminCompletFichier}")
 
                 ' Déplacement du fichier avec les nouveaux paramètres (jusqu'à 5 tentatives)
+                ' Nothing to change: moving the file onto itself would delete it (MoveFile deletes the destination first)
+                If Path.GetFullPath(NEW_CheminCompletFichier) = Path.GetFullPath(OLD_CheminCompletFichier) Then Exit Sub
                 Dim isFileMoved As Boolean = False
                 MoveFile(OLD_CheminCompletFichier, NEW_CheminCompletFichier, isFileMoved)
 
@@ -1878,7 +1880,7 @@ Public Module General
                 ' RENOMMAGE SANS DECOUPAGE
 
                 ' On reconstitue le chemin avec les nouvelles caractéristiques de fichier
-                Dim nomCompletFichier As String = System.IO.Path.GetDirectoryName(CheminCompletFichier) & strNomFichierTraiteSansExtension & strExtensionDestination
+                Dim nomCompletFichier As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(CheminCompletFichier), strNomFichierTraiteSansExtension & strExtensionDestination)
                 Dim contenu = File.ReadAllBytes(CheminCompletFichier)
 
                 AddLog("Création du fichier '" & nomCompletFichier & "' ...")
@@ -2261,6 +2263,8 @@ Public Module General
         ' A UNC path is accepted with no further check. Otherwise the path must start with a drive
         ' letter, a colon and a backslash: "C:\Data" passes, "C:" fails. The rest must avoid
         ' invalid path characters and : / ? * ". A Nothing path throws.
+        ' Off Windows, any absolute path of the platform is accepted.
+        If Path.DirectorySeparatorChar <> "\"c Then Return Path.IsPathRooted(path__1)
         If path__1.StartsWith("\\") Then
             ' Le dossier est un chemin UNC
             Return True

@@ -14,14 +14,17 @@ Public Class Program
     <STAThread>
     Public Shared Sub Main(args As String())
         Try
-            Dim log4netConfigFile As String = Application.StartupPath & "\\log4net.config"
+            Dim log4netConfigFile As String = Path.Combine(Application.StartupPath, "log4net.config")
             If File.Exists(log4netConfigFile) Then
-                MyLog.Configure(Application.StartupPath & "\\log4net.config", "TURBO", "ScriptPostTeletrans", "")
+                MyLog.Configure(Path.Combine(Application.StartupPath, "log4net.config"), "TURBO", "ScriptPostTeletrans", "")
             End If
             ' GetConsoleWindow returns IntPtr.Zero when there is no console window, and then
             ' nothing is hidden.
-            Dim WindowToHide As IntPtr = GetConsoleWindow()
-            ShowWindow(WindowToHide, SW_HIDE)
+            ' kernel32/user32 exist only on Windows.
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then
+                Dim WindowToHide As IntPtr = GetConsoleWindow()
+                ShowWindow(WindowToHide, SW_HIDE)
+            End If
 
             General.AddLigneLog()
             General.AddLog("Début du script", General.EnumLevelLog.Info)
