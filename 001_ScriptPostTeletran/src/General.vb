@@ -444,7 +444,8 @@ Public Module General
             End If
 
             ' CONSERVER OU SUPPRIMER LE FICHIER IMPUTE
-            If (Parametres.Decoup_ConserverFichierOrigine = False) Then
+            ' (an output written under the input's own name, e.g. a one-statement XML, is not deleted)
+            If (Parametres.Decoup_ConserverFichierOrigine = False) AndAlso Not dicFichiers.ContainsKey(FileName) Then
                 ' The original is removed after all outputs have been attempted, even if some
                 ' writes failed, since those failures are only logged.
                 Try
