@@ -401,7 +401,7 @@ namespace LanteNoDll
                     ProcessStartInfo info = new ProcessStartInfo()
                     {
                         UseShellExecute = true,
-                        FileName = @"C:\Users\Public\LanteNo\ScriptPostTeletran.exe",
+                        FileName = Path.Combine(BaseDir, "ScriptPostTeletran.exe"),
                         Arguments = "\"" + string.Join("|", filesSet) + "\""
                     };
                     Process.Start(info);

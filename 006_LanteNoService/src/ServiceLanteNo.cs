@@ -162,7 +162,7 @@ namespace LanteNoService
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            this.ServiceName = "Service1";
+            this.ServiceName = "ServiceLanteNo";
         }
     }
 }

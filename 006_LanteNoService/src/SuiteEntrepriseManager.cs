@@ -57,7 +57,7 @@ namespace LanteNoService
             // Essai récupération chemin settings.config via fichier CHEMIN_SETTINGS_CONFIG
             try
             {
-                string pathCheminSettingsConfig = baseDir + @"\CHEMIN_SETTINGS_CONFIG.txt";
+                string pathCheminSettingsConfig = Path.Combine(baseDir, "CHEMIN_SETTINGS_CONFIG.txt");
                 if (File.Exists(pathCheminSettingsConfig))
                 {
                     exePath = File.ReadAllText(pathCheminSettingsConfig);
@@ -352,7 +352,7 @@ namespace LanteNoService
                 }
 
                 var response = (HttpWebResponse)request.GetResponse();
-                var responseString = new StreamReader(response.GetResponseStream()).ReadToEnd() ?? "";
+                string responseString; using (var reader = new StreamReader(response.GetResponseStream())) responseString = reader.ReadToEnd() ?? "";
 
                 if (responseString.Length == 0)
                 {
@@ -797,7 +797,7 @@ namespace LanteNoService
 
                 #region READ RESPONSEHTTP
                 var response = (HttpWebResponse)request.GetResponse();
-                var responseString = new StreamReader(response.GetResponseStream()).ReadToEnd() ?? "";
+                string responseString; using (var reader = new StreamReader(response.GetResponseStream())) responseString = reader.ReadToEnd() ?? "";
                 MyLogger.InfoService(p + "HTTP RESPONSE after uploading files " + response.StatusCode + ": (length " + responseString.Length + ") " + responseString);
 
                 if (responseString.Length == 0)
@@ -1040,7 +1040,7 @@ namespace LanteNoService
 
                     #region RESULTATS ENVOI FICHIERS
 
-                    uploadResult = FacturesActionAfterUpload(httpResponse, actionAfterUpload, GlobalSettings.actionAfterUploadFacFourn, p, filesToZip, dicoFichiersZippesFichiersSource);
+                    uploadResult = FacturesActionAfterUpload(httpResponse, actionAfterUpload, GlobalSettings.folderAfterUploadFacFourn, p, filesToZip, dicoFichiersZippesFichiersSource);
 
                     nbFilesSucessTotal += uploadResult.nbFilesSucess;
                     nbFilesFailedTotal += uploadResult.nbFilesFailed;
@@ -1330,7 +1330,7 @@ namespace LanteNoService
         {
             try
             {
-                var responseString = new StreamReader(responseHttp.GetResponseStream()).ReadToEnd() ?? "";
+                string responseString; using (var reader = new StreamReader(responseHttp.GetResponseStream())) responseString = reader.ReadToEnd() ?? "";
 
                 int nbFilesSuccess = 0;
                 int nbFilesFailed = 0;
@@ -1512,13 +1512,13 @@ namespace LanteNoService
                 ? "Factures TRAITEES"
                 : "Factures en ERREUR";
 
-            var newPath = Path.GetDirectoryName(dirName + "\\" + nameFolder + "\\");
+            var newPath = Path.Combine(dirName, nameFolder);
             if (!Directory.Exists(newPath))
             {
                 Directory.CreateDirectory(newPath);
             }
 
-            var returned = dirName + "\\" + nameFolder + "\\" + fileName;
+            var returned = Path.Combine(dirName, nameFolder, fileName);
             return returned;
         }
 
@@ -1528,7 +1528,7 @@ namespace LanteNoService
             string fileName = Path.GetFileNameWithoutExtension(fullFilePath);
             var fileNameExt = Path.GetExtension(fullFilePath);
 
-            var returned = $"{dirName}\\{fileName}_{DateTime.Now:yyyy-MM-dd_HH-mm-ss}{fileNameExt}";
+            var returned = Path.Combine(dirName, $"{fileName}_{DateTime.Now:yyyy-MM-dd_HH-mm-ss}{fileNameExt}");
             return returned;
         }
 
