@@ -351,7 +351,7 @@ namespace LanteNo
         {
             if (e.ColumnIndex == 4 && e.RowIndex >= 0)
             {
-                dataGridViewFoldersRetour.Rows.RemoveAt(e.RowIndex);
+                ((System.Data.DataRowView)dataGridViewFoldersRetour.Rows[e.RowIndex].DataBoundItem).Delete();
             }
         }
 
@@ -359,7 +359,7 @@ namespace LanteNo
         {
             if (e.ColumnIndex == 5 && e.RowIndex >= 0)
             {
-                dataGridViewFolder.Rows.RemoveAt(e.RowIndex);
+                ((System.Data.DataRowView)dataGridViewFolder.Rows[e.RowIndex].DataBoundItem).Delete();
             }
         }
 
@@ -511,7 +511,7 @@ namespace LanteNo
 
                 if (e.ColumnIndex == 0 && e.RowIndex >= 0 && e.RowIndex < dataGridViewExtension.Rows.Count)
                 {
-                    dataGridViewExtension.Rows.RemoveAt(e.RowIndex);
+                    ((System.Data.DataRowView)dataGridViewExtension.Rows[e.RowIndex].DataBoundItem).Delete();
                 }
             }
             catch (Exception ex)

@@ -345,7 +345,7 @@ namespace LanteNo
             {
                 // Column 5 is the delete button. A RowIndex of -1 is the header row and is
                 // ignored.
-                dataGridView_FacFourn_Folders.Rows.RemoveAt(e.RowIndex);
+                ((System.Data.DataRowView)dataGridView_FacFourn_Folders.Rows[e.RowIndex].DataBoundItem).Delete();
             }
         }
 

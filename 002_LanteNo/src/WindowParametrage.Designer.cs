@@ -550,7 +550,7 @@ namespace LanteNo
             // pictureBoxExtension
             // 
             this.pictureBoxExtension.Image = System.Drawing.SystemIcons.Information.ToBitmap();
-            this.pictureBoxExtension.Location = new System.Drawing.Point(290, 24);
+            this.pictureBoxExtension.Location = new System.Drawing.Point(255, 24);
             this.pictureBoxExtension.Name = "pictureBoxExtension";
             this.pictureBoxExtension.Size = new System.Drawing.Size(18, 18);
             this.pictureBoxExtension.SizeMode = System.Windows.Forms.PictureBoxSizeMode.Zoom;
@@ -798,7 +798,7 @@ namespace LanteNo
             this.labelVideoDemo.AutoSize = true;
             this.labelVideoDemo.Cursor = System.Windows.Forms.Cursors.Hand;
             this.labelVideoDemo.ForeColor = System.Drawing.Color.Blue;
-            this.labelVideoDemo.Location = new System.Drawing.Point(200, 143);
+            this.labelVideoDemo.Location = new System.Drawing.Point(185, 143);
             this.labelVideoDemo.Name = "labelVideoDemo";
             this.labelVideoDemo.TabIndex = 6;
             this.labelVideoDemo.Text = "vidéo de démonstration";
@@ -1075,6 +1075,7 @@ namespace LanteNo
             this.showTaskAller.TabIndex = 12;
             this.showTaskAller.Text = "Voir les tâches planifiées";
             this.showTaskAller.UseVisualStyleBackColor = true;
+            this.showTaskAller.Visible = false;
             this.showTaskAller.Click += new System.EventHandler(this.showTaskScheduler_Click);
             // 
             // panelFichiersAllee
@@ -1104,6 +1105,7 @@ namespace LanteNo
             this.labelCreationTaskAller.Name = "labelCreationTaskAller";
             this.labelCreationTaskAller.TabIndex = 1;
             this.labelCreationTaskAller.Text = "Tâche enregistrée le : -";
+            this.labelCreationTaskAller.Visible = false;
             // 
             // infoLastRunTaskAller
             // 
@@ -1112,6 +1114,7 @@ namespace LanteNo
             this.infoLastRunTaskAller.Name = "infoLastRunTaskAller";
             this.infoLastRunTaskAller.TabIndex = 2;
             this.infoLastRunTaskAller.Text = "Dernière exécution : -";
+            this.infoLastRunTaskAller.Visible = false;
             // 
             // groupBox6
             // 
@@ -1246,6 +1249,7 @@ namespace LanteNo
             this.showTaskRetour.TabIndex = 10;
             this.showTaskRetour.Text = "Voir les tâches planifiées";
             this.showTaskRetour.UseVisualStyleBackColor = true;
+            this.showTaskRetour.Visible = false;
             this.showTaskRetour.Click += new System.EventHandler(this.showTaskScheduler_Click);
             // 
             // panelFichiersRetour
@@ -1275,6 +1279,7 @@ namespace LanteNo
             this.labelCreationTaskRetour.Name = "labelCreationTaskRetour";
             this.labelCreationTaskRetour.TabIndex = 1;
             this.labelCreationTaskRetour.Text = "Tâche enregistrée le : -";
+            this.labelCreationTaskRetour.Visible = false;
             // 
             // infoLastRunTaskRetour
             // 
@@ -1283,6 +1288,7 @@ namespace LanteNo
             this.infoLastRunTaskRetour.Name = "infoLastRunTaskRetour";
             this.infoLastRunTaskRetour.TabIndex = 2;
             this.infoLastRunTaskRetour.Text = "Dernière exécution : -";
+            this.infoLastRunTaskRetour.Visible = false;
             // 
             // tabControl2
             // 
@@ -1580,6 +1586,7 @@ namespace LanteNo
             this.btnShowTask_FacFourn.TabIndex = 12;
             this.btnShowTask_FacFourn.Text = "Voir les tâches planifiées";
             this.btnShowTask_FacFourn.UseVisualStyleBackColor = true;
+            this.btnShowTask_FacFourn.Visible = false;
             this.btnShowTask_FacFourn.Click += new System.EventHandler(this.showTaskScheduler_Click);
             // 
             // panel2
@@ -1609,6 +1616,7 @@ namespace LanteNo
             this.lblCreation_Tache_FacFourn.Name = "lblCreation_Tache_FacFourn";
             this.lblCreation_Tache_FacFourn.TabIndex = 1;
             this.lblCreation_Tache_FacFourn.Text = "Tâche enregistrée le : -";
+            this.lblCreation_Tache_FacFourn.Visible = false;
             // 
             // lblLastRun_Tache_FacFourn
             // 
@@ -1617,6 +1625,7 @@ namespace LanteNo
             this.lblLastRun_Tache_FacFourn.Name = "lblLastRun_Tache_FacFourn";
             this.lblLastRun_Tache_FacFourn.TabIndex = 2;
             this.lblLastRun_Tache_FacFourn.Text = "Dernière exécution : -";
+            this.lblLastRun_Tache_FacFourn.Visible = false;
             // 
             // tabPage10
             // 
@@ -1904,6 +1913,7 @@ namespace LanteNo
             this.btnShowTask_FacClient.TabIndex = 12;
             this.btnShowTask_FacClient.Text = "Voir les tâches planifiées";
             this.btnShowTask_FacClient.UseVisualStyleBackColor = true;
+            this.btnShowTask_FacClient.Visible = false;
             this.btnShowTask_FacClient.Click += new System.EventHandler(this.showTaskScheduler_Click);
             // 
             // panel1
@@ -1933,6 +1943,7 @@ namespace LanteNo
             this.lblCreation_Tache_FacClient.Name = "lblCreation_Tache_FacClient";
             this.lblCreation_Tache_FacClient.TabIndex = 1;
             this.lblCreation_Tache_FacClient.Text = "Tâche enregistrée le : -";
+            this.lblCreation_Tache_FacClient.Visible = false;
             // 
             // lblLastRun_Tache_FacClient
             // 
@@ -1941,6 +1952,7 @@ namespace LanteNo
             this.lblLastRun_Tache_FacClient.Name = "lblLastRun_Tache_FacClient";
             this.lblLastRun_Tache_FacClient.TabIndex = 2;
             this.lblLastRun_Tache_FacClient.Text = "Dernière exécution : -";
+            this.lblLastRun_Tache_FacClient.Visible = false;
             // 
             // groupBox9
             // 

@@ -60,8 +60,8 @@ namespace Microsoft.Win32.TaskScheduler
                 else
                     trigger = new DailyTrigger();
                 trigger.StartBoundary = Parse((string)t.Attribute("start"));
-                trigger.Repetition = new RepetitionPattern(TimeSpan.Parse((string)t.Attribute("interval")),
-                    TimeSpan.Parse((string)t.Attribute("duration")), (bool)t.Attribute("stopAtDurationEnd"));
+                trigger.Repetition = new RepetitionPattern((TimeSpan)t.Attribute("interval"),
+                    (TimeSpan)t.Attribute("duration"), (bool)t.Attribute("stopAtDurationEnd"));
                 def.Triggers.Add(trigger);
             }
             foreach (XElement a in x.Elements("Exec"))
