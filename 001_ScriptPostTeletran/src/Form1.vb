@@ -790,6 +790,8 @@ Public Class Form1
     Private Sub RefreshGrilleListeCompte(Optional changeWidth As Object = False)
         Try
 
+            ' Unbound first: Mono ignores a rebind to the same table, whose columns may be new.
+            ListeCompte_dgv.DataSource = Nothing
             ListeCompte_dgv.DataSource = dtListeCompte
             ListeCompte_dgv.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
             If ListeCompte_dgv.Columns.Count > 1 Then

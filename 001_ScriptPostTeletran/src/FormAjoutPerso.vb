@@ -346,6 +346,8 @@ Public Class FormAjoutPerso
 
     Private Sub Parcours_RefreshGrille()
         Try
+            ' Unbound first: Mono clears a bound grid here and ignores a rebind to the same table.
+            Parcours_dgv.DataSource = Nothing
             Parcours_dgv.Rows.Clear()
             Parcours_dgv.DataSource = _dtParcoursFichiers
             ' Sorting is turned off so a grid row index stays the index of the same DataTable row.
