@@ -1,0 +1,117 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Reflection;
+using System.Windows.Forms;
+using LanteNoDll;
+using LanteNoDll.Models;
+using Microsoft.Win32.TaskScheduler;
+using Xunit;
+
+namespace LanteNo.Tests
+{
+    /// <summary>
+    /// LanteNo's settings window (cmd=settings), opened and driven through its own controls and
+    /// handlers. Needs a display (xvfb-run).
+    /// </summary>
+    public class WindowParametrageTests
+    {
+        private static T Field<T>(WindowParametrage w, string name)
+        {
+            return (T)typeof(WindowParametrage).GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(w);
+        }
+
+        private static string NewFolder()
+        {
+            string dir = Path.Combine(Path.GetTempPath(), "lanteno-tests", Path.GetRandomFileName());
+            Directory.CreateDirectory(dir);
+            Environment.SetEnvironmentVariable("TASKSCHEDULER_STANDIN_DIR", Path.Combine(dir, "tasks"));
+            return dir;
+        }
+
+        [Fact]
+        public void SaveWritesTheFoldersActionAndExtensionsChosenInTheWindow()
+        {
+            string dir = NewFolder();
+            string kept = Directory.CreateDirectory(Path.Combine(dir, "kept")).FullName;
+            string removed = Directory.CreateDirectory(Path.Combine(dir, "removed")).FullName;
+            File.WriteAllText(Path.Combine(kept, "new.txt"), "x");
+            File.WriteAllText(Path.Combine(kept, "skipped.log"), "x");
+            GlobalSettings.CONFIG_FILE = Path.Combine(dir, "settings.config");
+            GlobalSettings.folders = new List<InfoFolder>();
+            GlobalSettings.foldersRetour = new List<InfoFolderRetour>();
+            GlobalSettings.foldersFacFourn = new List<InfoFolder>();
+            GlobalSettings.foldersFacClient = new List<InfoFolder>();
+            GlobalSettings.skipExtensions = new List<string>();
+            GlobalSettings.actionAfterUpload = "DATEBAK";
+            GlobalSettings.PathScriptApresRecuperation = null;
+
+            using (WindowParametrage w = new WindowParametrage())
+            {
+                w.Show();
+                foreach (string folder in new[] { kept, removed })
+                {
+                    Field<TextBox>(w, "textBoxFolderToAdd").Text = folder;
+                    Field<Button>(w, "buttonAddFolder").PerformClick();
+                }
+                // The delete icon (column 5) of the second row.
+                typeof(WindowParametrage).GetMethod("dataGridViewFolder_CellClick", BindingFlags.NonPublic | BindingFlags.Instance)
+                    .Invoke(w, new object[] { Field<DataGridView>(w, "dataGridViewFolder"), new DataGridViewCellEventArgs(5, 1) });
+                Field<RadioButton>(w, "radioButtonSuppression").Checked = true;
+
+                Field<TabControl>(w, "tabControl1").SelectedIndex = 1;
+                Field<CheckBox>(w, "checkBoxExtension").Checked = true;
+                Field<TextBox>(w, "textBoxExtToAdd").Text = ".log";
+                Field<Button>(w, "buttonAddExt").PerformClick();
+
+                Field<Button>(w, "button2").PerformClick();
+                Assert.True(w.IsDisposed);
+            }
+
+            string[] lines = File.ReadAllLines(GlobalSettings.CONFIG_FILE);
+            Assert.Contains(kept + ";*.*", lines);
+            Assert.DoesNotContain(removed + ";*.*", lines);
+            Assert.Contains("ACTION_AFTER_UPLOAD=DELETE", lines);
+            Assert.Contains("SKIP_EXTENSIONS=.log", lines);
+            // What LanteNo answers after the window closes: the new files of the saved folders.
+            Assert.Equal(1, Utils.GetNewFilesToSend(GlobalSettings.folders));
+        }
+
+        [Fact]
+        public void RegisteredTasksAreShownBackWithTheirDaysAndTime()
+        {
+            NewFolder();
+            DateTime registered = new DateTime(2024, 5, 6, 10, 20, 30);
+            using (TaskService ts = new TaskService())
+            {
+                TaskDefinition aller = ts.NewTask();
+                aller.RegistrationInfo.Date = registered;
+                aller.Triggers.Add(new WeeklyTrigger { StartBoundary = DateTime.Today.AddHours(7.75), DaysOfWeek = DaysOfTheWeek.Monday | DaysOfTheWeek.Friday });
+                aller.Triggers.Add(new DailyTrigger { StartBoundary = DateTime.Today.AddHours(7.75), Repetition = new RepetitionPattern(TimeSpan.FromMinutes(30), TimeSpan.Zero, false) });
+                aller.Actions.Add(new ExecAction("LanteNoService.exe", "-TASK ALLER"));
+                ts.RootFolder.RegisterTaskDefinition("LanteNoTaskSensAller", aller, TaskCreation.CreateOrUpdate, @"DOMAIN\user", "pw", TaskLogonType.Password);
+
+                TaskDefinition fourn = ts.NewTask();
+                fourn.RegistrationInfo.Date = registered;
+                fourn.Triggers.Add(new WeeklyTrigger { StartBoundary = DateTime.Today.AddHours(18.5), DaysOfWeek = DaysOfTheWeek.AllDays });
+                fourn.Actions.Add(new ExecAction("LanteNoService.exe", "-TASK FACFOURN"));
+                ts.RootFolder.RegisterTaskDefinition("LanteNoTaskFactureFournisseur", fourn);
+            }
+
+            using (WindowParametrage w = new WindowParametrage())
+            {
+                Assert.True(Field<CheckBox>(w, "cbLundiAller").Checked);
+                Assert.False(Field<CheckBox>(w, "cbMardiAller").Checked);
+                Assert.True(Field<CheckBox>(w, "cbVendrediAller").Checked);
+                Assert.False(Field<CheckBox>(w, "cbDimancheAller").Checked);
+                Assert.Equal(new TimeSpan(7, 45, 0), Field<DateTimePicker>(w, "timePickerAller").Value.TimeOfDay);
+                Assert.Equal("Tâche enregistrée le : " + registered, Field<Label>(w, "labelCreationTaskAller").Text);
+                Assert.True(Field<CheckBox>(w, "cbDimanche_FacFourn").Checked);
+                Assert.Equal(new TimeSpan(18, 30, 0), Field<DateTimePicker>(w, "dtPicker_Tache_FacFourn").Value.TimeOfDay);
+                Assert.Equal("Dernière exécution : -", Field<Label>(w, "lblLastRun_Tache_FacFourn").Text);
+                // No return task was registered: its label keeps the designer text.
+                Assert.Equal("Tâche enregistrée le : -", Field<Label>(w, "labelCreationTaskRetour").Text);
+            }
+        }
+    }
+}
