@@ -2,12 +2,13 @@ Imports System.IO
 Imports System.Text
 
 ''' <summary>
-''' The settings file ScriptPostTeletran.ini beside the exe, one "key=value" line per setting in
-''' UTF-8 (the value is everything after the first "="). Read returns the stored text, an empty one
-''' included, and the default only when the key is absent. Write rewrites the file at once.
+''' The settings file ScriptPostTeletran.ini beside the exe (this assembly's folder), one
+''' "key=value" line per setting in UTF-8 (the value is everything after the first "="). Read
+''' returns the stored text, an empty one included, and the default only when the key is absent.
+''' Write rewrites the file at once.
 ''' </summary>
 Public Class FileIni
-    Public Shared ReadOnly Property Chemin As String = Path.Combine(Application.StartupPath, "ScriptPostTeletran.ini")
+    Public Shared ReadOnly Property Chemin As String = Path.Combine(Path.GetDirectoryName(GetType(FileIni).Assembly.Location), "ScriptPostTeletran.ini")
 
     Private Shared Function Charger() As Dictionary(Of String, String)
         Dim valeurs As New Dictionary(Of String, String)

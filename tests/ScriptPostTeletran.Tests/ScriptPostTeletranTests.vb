@@ -9,7 +9,7 @@ Imports ScriptPostTeletran.FormParcoursFichier
 ''' <summary>
 ''' ScriptPostTeletran's jobs through its own code. Settings go to the program's fixed
 ''' ScriptPostTeletran.ini beside the exe (the test output folder), rewritten by each test; each
-''' test makes its sample files in folders of its own.
+''' test makes its sample files in folders of its own under essais/ there.
 ''' </summary>
 Public Class ScriptPostTeletranTests
     Private Const CompteA As String = "00011112222"
@@ -18,7 +18,7 @@ Public Class ScriptPostTeletranTests
     Private Const IbanB As String = "FR7630004000010003333444455"
 
     Private Shared Function NewDir() As String
-        Return Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "spt-tests", Path.GetRandomFileName())).FullName
+        Return Directory.CreateDirectory(Path.Combine(Path.GetDirectoryName(FileIni.Chemin), "essais", Path.GetRandomFileName())).FullName
     End Function
 
     ''' <summary>Empties the settings file, then writes the given key/value pairs.</summary>
@@ -269,6 +269,9 @@ Public Class ScriptPostTeletranTests
     <Fact>
     Public Sub DialoguesDeRegleRelisentLaRegleEtLaRendentDansTag()
         Dim dest = NewDir()
+        ' FormAjoutDossier takes an absolute path of the platform only.
+        Assert.True(General.IsCheminValide(dest))
+        Assert.False(General.IsCheminValide("relatif"))
         Ini()
         ListeComptes("L1", CompteA)
         Dim elts As New ElementsFormParcoursFichier With {.cboListeComptes = "L1", .chkNomFichierDestination = True, .txtNomFichierDestination = "cpt_[&NC]",
