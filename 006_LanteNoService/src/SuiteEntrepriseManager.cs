@@ -1565,6 +1565,8 @@ namespace LanteNoService
         {
             try
             {
+                // One notification at a time: Mono's NotifyIcon fails when a second balloon comes over the first.
+                RemoveDesktopNotification();
                 notificationIcon = new NotifyIcon();
                 notificationIcon.Visible = true;
                 notificationIcon.Icon = Icon.ExtractAssociatedIcon(Assembly.GetExecutingAssembly().Location);
