@@ -711,9 +711,9 @@ namespace LanteNo
                 // covers header clicks, where RowIndex is -1.
                 if (e.ColumnIndex == 3 && e.RowIndex >= 0 && e.RowIndex < dataGridViewFilesToSync.Rows.Count)
                 {
-                    // Removing the grid row also removes the matching row from the bound
-                    // DataTable, which StartProcessing reads.
-                    dataGridViewFilesToSync.Rows.RemoveAt(e.RowIndex);
+                    // Deleting the row from the bound view removes it from the DataTable, which
+                    // StartProcessing reads, and from the grid (Mono's Rows.RemoveAt leaves the table as is).
+                    tableFilesToSync.DefaultView.Delete(e.RowIndex);
                 }
             }
             catch (Exception err)
