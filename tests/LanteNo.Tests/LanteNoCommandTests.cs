@@ -164,7 +164,7 @@ namespace LanteNo.Tests
             var random = new Random(4);
             string outDir = Folder("out"), other = Folder("other");
             var contents = new Dictionary<string, byte[]>();
-            foreach (var f in new[] { Tuple.Create(outDir, "big1.bin", 700000), Tuple.Create(outDir, "small.txt", 10), Tuple.Create(other, "big2.bin", 700000), Tuple.Create(other, "more.txt", 10) })
+            foreach (var f in new[] { Tuple.Create(outDir, "big1.bin", 700000), Tuple.Create(outDir, "small.txt", 10), Tuple.Create(other, "big2.bin", 700000), Tuple.Create(other, "big3.bin", 700000) })
             {
                 contents[f.Item2] = new byte[f.Item3];
                 random.NextBytes(contents[f.Item2]);
@@ -182,7 +182,7 @@ namespace LanteNo.Tests
             });
             Assert.Equal("OK_ZIP", answer);
             int count = Directory.GetFiles(Path.Combine(Work, "zips")).Length;
-            Assert.True(count >= 2);
+            Assert.True(count >= 3);
             var pathFiles = JObject.Parse(File.ReadAllText(Path.Combine(Pub, "PathFiles.txt")));
             Assert.Equal(3, pathFiles.Count);
 
