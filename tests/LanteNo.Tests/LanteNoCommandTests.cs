@@ -20,7 +20,7 @@ namespace LanteNo.Tests
     // message (4-byte little-endian length, then UTF-8) on stdin, the framed answers read back from stdout. Each test
     // works in a folder of its own: the working directory (which holds the fixed folder "C:\Users\Public\LanteNo"
     // and "zips"), HOME, XDG_DATA_HOME (settings.config) and TMPDIR. Windows are found and clicked on the xvfb display.
-    public class LanteNoCommandTests
+    public class LanteNoCommandTests : IDisposable
     {
         private static readonly string ExeDir = FindExeDir();
         private readonly string dir = Path.Combine(Path.GetTempPath(), "lanteno-tests", Path.GetRandomFileName());
@@ -32,6 +32,11 @@ namespace LanteNo.Tests
         {
             foreach (string d in new[] { Work, Path.Combine(dir, "home"), Path.Combine(dir, "tmp"), Path.GetDirectoryName(SettingsFile) })
                 Directory.CreateDirectory(d);
+        }
+
+        public void Dispose()
+        {
+            try { Directory.Delete(dir, true); } catch (IOException) { }
         }
 
         // LanteNo's own output folder: the test's output path with the test project's folder replaced by 002's.
@@ -278,8 +283,9 @@ namespace LanteNo.Tests
             Settings("[FOLDERS_RETOUR]", rel + ";REL", all + ";TOUS", "", "[OTHERS]", "SCRIPT_POST_TELETRAN=TRUE");
             // What ScriptPostTeletran is given is written down by this spy put where LanteNo starts it.
             string spy = Path.Combine(Directory.CreateDirectory(Pub).FullName, "ScriptPostTeletran.exe");
-            new Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(new System.CodeDom.Compiler.CompilerParameters { GenerateExecutable = true, OutputAssembly = spy },
+            var compiled = new Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(new System.CodeDom.Compiler.CompilerParameters { GenerateExecutable = true, OutputAssembly = spy },
                 "class Spy { static void Main(string[] a) { System.IO.File.WriteAllLines(System.AppDomain.CurrentDomain.BaseDirectory + \"/args.txt\", a); } }");
+            Assert.False(compiled.Errors.HasErrors);
             var zip = new MemoryStream();
             var content = new byte[300000];
             new Random(1).NextBytes(content);
@@ -304,6 +310,7 @@ namespace LanteNo.Tests
             Assert.Equal(new[] { "i.SDD_IMP", "r1.REL", "r2.EXT" }, Directory.GetFiles(all).Select(Path.GetFileName).OrderBy(n => n));
             Assert.Equal(content, File.ReadAllBytes(Path.Combine(rel, "r1.REL")));
             Assert.Contains(SettingsLines, l => l.StartsWith("DATE_DERNIERE_RECUPERATION="));
+            Assert.True(File.Exists(Path.Combine(Pub, "args.txt")), File.ReadAllText(Path.Combine(Pub, "log", "ServiceTask.log")));
             string args = File.ReadAllText(Path.Combine(Pub, "args.txt")).Trim();
             Assert.Equal(5, args.Split('|').Length);
             Assert.Contains(Path.Combine(all, "i.SDD_IMP"), args.Split('|'));
