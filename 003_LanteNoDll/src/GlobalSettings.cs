@@ -62,6 +62,9 @@ namespace LanteNoDll
             bool is_folder_factfourn_block = false;
             bool is_folder_factclient_block = false;
             isFactureEnabled = false;
+            UrlServerSeo = null;
+            EmailUserSeo = null;
+            DateCreationAppairage = null;
 
             foreach (string ln in lines)
             {

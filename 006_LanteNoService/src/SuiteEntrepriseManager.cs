@@ -447,7 +447,7 @@ namespace LanteNoService
                         var compressedContents = Convert.FromBase64String(fichier.Contenu);
 
                         MyLogger.InfoService("Copie fichier " + cheminCompletFichierSource + " ...");
-                        SaveFileAs(cheminCompletFichierSource, compressedContents);
+                        SaveFileAs(ref cheminCompletFichierSource, compressedContents);
                         if (GlobalSettings.LancerScriptPostTeletran)
                         {
                             lstFilesCopiedIntoFolderInDest.Add(cheminCompletFichierSource);
@@ -485,7 +485,7 @@ namespace LanteNoService
             }
         }
 
-        private static void SaveFileAs(string cheminComplet, byte[] input)
+        private static void SaveFileAs(ref string cheminComplet, byte[] input)
         {
             try
             {

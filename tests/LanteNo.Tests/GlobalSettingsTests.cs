@@ -40,6 +40,8 @@ namespace LanteNo.Tests
             GlobalSettings.actionAfterUploadFacFourn = "DELETE";
             GlobalSettings.isFactureEnabled = true;
             GlobalSettings.UrlServerSeo = "http://127.0.0.1:8080/GetFichiers";
+            GlobalSettings.EmailUserSeo = "me@example";
+            GlobalSettings.DateCreationAppairage = "16/12/2026 10:00:00";
             GlobalSettings.LancerScriptPostTeletran = true;
             GlobalSettings.skipExtensions = new List<string> { ".tmp" };
             GlobalSettings.UpdateConfigFile();
@@ -66,6 +68,13 @@ namespace LanteNo.Tests
             Assert.Equal("http://127.0.0.1:8080/GetFichiers", GlobalSettings.UrlServerSeo);
             Assert.True(GlobalSettings.LancerScriptPostTeletran);
             Assert.Equal(new[] { ".tmp" }, GlobalSettings.skipExtensions);
+
+            // A file that no longer holds the pairing (unpairing_secom) forgets the one read before.
+            File.WriteAllLines(GlobalSettings.CONFIG_FILE, new[] { "[OTHERS]", "ACTION_AFTER_UPLOAD=BAK" });
+            GlobalSettings.ReadConfigFile();
+            Assert.Null(GlobalSettings.UrlServerSeo);
+            Assert.Null(GlobalSettings.EmailUserSeo);
+            Assert.Null(GlobalSettings.DateCreationAppairage);
         }
 
         [Fact]

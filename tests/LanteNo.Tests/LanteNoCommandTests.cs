@@ -275,17 +275,25 @@ namespace LanteNo.Tests
             Assert.Equal(new[] { "a.txt", "b.txt" }, Directory.GetFiles(folder).Select(Path.GetFileName).OrderBy(n => n));
         }
 
+        // What ScriptPostTeletran is given is written down (args.txt) by this spy put in pub, the folder where LanteNo
+        // and the service start it. Mono's process start looks for C:\Users\Public\LanteNo\ScriptPostTeletran.exe at
+        // /Users/Public/LanteNo (README): the caller removes that link.
+        internal static void PutScriptPostTeletranSpy(string pub)
+        {
+            string spy = Path.Combine(Directory.CreateDirectory(pub).FullName, "ScriptPostTeletran.exe");
+            var compiled = new Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(new System.CodeDom.Compiler.CompilerParameters { GenerateExecutable = true, OutputAssembly = spy },
+                "class Spy { static void Main(string[] a) { System.IO.File.WriteAllLines(System.AppDomain.CurrentDomain.BaseDirectory + \"/args.txt\", a); } }");
+            Assert.False(compiled.Errors.HasErrors);
+            Directory.CreateDirectory("/Users/Public");
+            Process.Start("ln", "-sfn \"" + Path.GetFullPath(pub) + "\" /Users/Public/LanteNo").WaitForExit();
+        }
+
         // A message of a few hundred KB, which the pipe hands over in pieces.
         [Fact]
         public void SaveZipCopiesTheFilesByTypeAndStartsScriptPostTeletran()
         {
             string rel = Folder("rel"), all = Folder("all");
             Settings("[FOLDERS_RETOUR]", rel + ";REL", all + ";TOUS", "", "[OTHERS]", "SCRIPT_POST_TELETRAN=TRUE");
-            // What ScriptPostTeletran is given is written down by this spy put where LanteNo starts it.
-            string spy = Path.Combine(Directory.CreateDirectory(Pub).FullName, "ScriptPostTeletran.exe");
-            var compiled = new Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(new System.CodeDom.Compiler.CompilerParameters { GenerateExecutable = true, OutputAssembly = spy },
-                "class Spy { static void Main(string[] a) { System.IO.File.WriteAllLines(System.AppDomain.CurrentDomain.BaseDirectory + \"/args.txt\", a); } }");
-            Assert.False(compiled.Errors.HasErrors);
             var zip = new MemoryStream();
             var content = new byte[300000];
             new Random(1).NextBytes(content);
@@ -294,9 +302,7 @@ namespace LanteNo.Tests
                     using (Stream s = archive.CreateEntry(name, CompressionLevel.NoCompression).Open())
                         s.Write(content, 0, name == "r1.REL" ? content.Length : 10);
 
-            // Mono's process start looks for C:\Users\Public\LanteNo\ScriptPostTeletran.exe at /Users/Public/LanteNo (README).
-            Directory.CreateDirectory("/Users/Public");
-            Process.Start("ln", "-sfn \"" + Pub + "\" /Users/Public/LanteNo").WaitForExit();
+            PutScriptPostTeletranSpy(Pub);
             try
             {
                 Assert.Equal("OK", Answer(Frame("save_zip", ",\"zip\":\"" + Convert.ToBase64String(zip.ToArray()) + "\"")));

@@ -103,15 +103,30 @@ namespace LanteNo.Tests
             Write("portal/outbox/SDD_IMP", "impaye.txt", "impaye 1");
             Write("portal/outbox/LCR_IMP", "lcr.txt", "lcr 1");
             Write("rel", "releve.txt", "old");
-
-            SuiteEntrepriseManager.ExecuteSync("RETOUR");
-            SuiteEntrepriseManager.ExecuteSync("RETOUR");
+            File.AppendAllLines(Path.Combine(dir, "settings.config"), new[] { "SCRIPT_POST_TELETRAN=TRUE" });
+            string pub = Path.Combine(dir, SuiteEntrepriseManager.baseDir), args = Path.Combine(pub, "args.txt");
+            LanteNoCommandTests.PutScriptPostTeletranSpy(pub);
+            try
+            {
+                SuiteEntrepriseManager.ExecuteSync("RETOUR");
+                SuiteEntrepriseManager.ExecuteSync("RETOUR");
+                for (int i = 0; i < 100 && !File.Exists(args); i++)
+                    Thread.Sleep(200);
+            }
+            finally
+            {
+                File.Delete("/Users/Public/LanteNo");
+            }
 
             Assert.Equal(new[] { "releve(1).txt", "releve.txt" }, Files("rel"));
             Assert.Equal("releve 1", File.ReadAllText(Path.Combine(dir, "rel", "releve(1).txt")));
             Assert.Equal(new[] { "impaye.txt" }, Files("sdd"));
             Assert.Equal(new[] { "impaye.txt", "lcr.txt", "releve.txt" }, Files("tous"));
             Assert.Empty(Files("portal/outbox"));
+            // ScriptPostTeletran is given the file received, not the older one of the same name.
+            string[] given = File.ReadAllText(args).Trim().Split('|');
+            Assert.Contains(Path.Combine(dir, "rel", "releve(1).txt"), given);
+            Assert.DoesNotContain(Path.Combine(dir, "rel", "releve.txt"), given);
         }
 
         [Theory]
