@@ -1069,7 +1069,7 @@ Public Class Form1
         ' Removing the grid row removes the bound table row, so the folder is dropped at the next
         ' save.
         If e.ColumnIndex = 5 AndAlso e.RowIndex >= 0 Then
-            Me.dataGridViewFolder.Rows.RemoveAt(e.RowIndex)
+            tableFoldersDecoupageDuplication.Rows.Remove(CType(Me.dataGridViewFolder.Rows(e.RowIndex).DataBoundItem, DataRowView).Row)
         End If
         If e.ColumnIndex = 0 AndAlso e.RowIndex >= 0 Then
             Try

@@ -564,6 +564,11 @@ namespace LanteNo
                     GlobalSettings.IsFichierConfigDansUserPublic = true;
                     GlobalSettings.CONFIG_FILE = _newConfigPath;
                 }
+                else
+                {
+                    GlobalSettings.IsFichierConfigDansUserPublic = false;
+                    GlobalSettings.CONFIG_FILE = Path.Combine(GlobalSettings.LOCAL_DATA, "settings.config");
+                }
 
                 string errorMsg = string.Empty;
                 // Saves the location choice first and then the settings, so the settings are

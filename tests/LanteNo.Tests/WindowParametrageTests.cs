@@ -37,7 +37,10 @@ namespace LanteNo.Tests
             string removed = Directory.CreateDirectory(Path.Combine(dir, "removed")).FullName;
             File.WriteAllText(Path.Combine(kept, "new.txt"), "x");
             File.WriteAllText(Path.Combine(kept, "skipped.log"), "x");
-            GlobalSettings.CONFIG_FILE = Path.Combine(dir, "settings.config");
+            // The per-user settings file, and the working directory that holds the public one (and LanteNo.ini).
+            GlobalSettings.LOCAL_DATA = dir;
+            Environment.CurrentDirectory = dir;
+            string config = GlobalSettings.CONFIG_FILE = Path.Combine(dir, "settings.config");
             GlobalSettings.folders = new List<InfoFolder>();
             GlobalSettings.foldersRetour = new List<InfoFolderRetour>();
             GlobalSettings.foldersFacFourn = new List<InfoFolder>();
@@ -64,11 +67,16 @@ namespace LanteNo.Tests
                 Field<TextBox>(w, "textBoxExtToAdd").Text = ".log";
                 Field<Button>(w, "buttonAddExt").PerformClick();
 
+                // The public file, then the per-user file again: the settings go back to the per-user file.
+                Field<RadioButton>(w, "rbFichierConf_Public").Checked = true;
+                Field<RadioButton>(w, "rbFichierConf_Multiple").Checked = true;
+
                 Field<Button>(w, "button2").PerformClick();
                 Assert.True(w.IsDisposed);
             }
 
-            string[] lines = File.ReadAllLines(GlobalSettings.CONFIG_FILE);
+            Assert.Equal(config, GlobalSettings.CONFIG_FILE);
+            string[] lines = File.ReadAllLines(config);
             Assert.Contains(kept + ";*.*", lines);
             Assert.DoesNotContain(removed + ";*.*", lines);
             Assert.Contains("ACTION_AFTER_UPLOAD=DELETE", lines);

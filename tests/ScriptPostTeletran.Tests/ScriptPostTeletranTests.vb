@@ -242,7 +242,7 @@ Public Class ScriptPostTeletranTests
 
     <Fact>
     Public Sub FenetreDeParametrageEnregistreEtRemontreSesValeurs()
-        Ini()
+        Ini("ModeSimple_listBoxFolders", B64("/data/a|/data/b"))
         Regles(New ElementsFormAjoutPerso With {.Global_rbActionGlobalesSurFichier = True, .cboCondition = "L'extension est", .txtCondition = "EXT", .chkDecoupage = True, .rbAction = ""})
         Using frm As New Form1
             Appeler(frm, "ChargerForm")
@@ -252,8 +252,11 @@ Public Class ScriptPostTeletranTests
             Ctl(frm, "Decoup_txtExtension").Text = "txt"
             Ctl(frm, "ScanFolder_txtSuffixeFichiersDecoupes").Text = "_fin"
             Ctl(frm, "divers_rbSupprimerFichier").Checked = True
+            ' The delete icon (column 5) of the first destination folder.
+            Appeler(frm, "dataGridViewFolder_CellClick", Nothing, New DataGridViewCellEventArgs(5, 0))
             Appeler(frm, "Enregistrer")
         End Using
+        Assert.Equal(B64("/data/b"), New FileIni().Read("ModeSimple_listBoxFolders", ""))
         Assert.Equal("txt", New FileIni().Read("Dupli_txtExtension", ""))
         Assert.Equal(Parametres.EnumTypeActionFichierDansAucuneRegle.SupprimerFichier, Parametres.ParametresDivers.FichierEnDehorsDesReglesPersonnalisees.TypeActionFichierDansAucuneRegle)
         Using frm As New Form1
