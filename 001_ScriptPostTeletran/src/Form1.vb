@@ -1066,7 +1066,7 @@ Public Class Form1
     End Sub
 
     Private Sub dataGridViewFolder_CellClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dataGridViewFolder.CellClick
-        ' Removing the grid row removes the bound table row, so the folder is dropped at the next
+        ' Removing the bound table row removes the grid row, so the folder is dropped at the next
         ' save.
         If e.ColumnIndex = 5 AndAlso e.RowIndex >= 0 Then
             tableFoldersDecoupageDuplication.Rows.Remove(CType(Me.dataGridViewFolder.Rows(e.RowIndex).DataBoundItem, DataRowView).Row)
