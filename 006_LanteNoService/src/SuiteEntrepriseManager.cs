@@ -998,12 +998,12 @@ namespace LanteNoService
                 int nbFilesSucessTotal = 0;
                 int nbFilesFailedTotal = 0;
                 UploadResult uploadResult;
+                Dictionary<string, string> dicoFichiersZippesFichiersSource = new Dictionary<string, string>();
 
                 do
                 {
                     List<string> filesToZip = new List<string>();
                     List<string> lstFilesCopiedIntoTempFolder = new List<string>();
-                    Dictionary<string, string> dicoFichiersZippesFichiersSource = new Dictionary<string, string>();
 
                     // Création d'un dossier temporaire unique pour tous les fichiers à sync pour ce dossier
                     tempDirectory = GetTemporaryDirectory();
@@ -1184,9 +1184,12 @@ namespace LanteNoService
                     var info = new FileInfo(file);
                     long fileSizeInBytes = info.Length;
 
+                    if (dicoFichiersZippesFichiersSource.ContainsValue(file))
+                        continue; // déjà pris lors d'un passage précédent
+
                     if (totalSizeBytes + fileSizeInBytes > limit10Mo)
                     {
-                        break; // 10Mo
+                        continue; // 10Mo
                     }
 
                     listFilesInFolderAccordingLimitSize.Add(file);

@@ -157,6 +157,7 @@ namespace LanteNo.Tests
         [InlineData("DIRDONE", "fourn/Factures TRAITEES/fac.pdf", "fourn/Factures en ERREUR/vide.pdf")]
         [InlineData("DELETE", null, "fourn/Factures en ERREUR/vide.pdf")]
         [InlineData("MOVE", "fourn_done/fac.pdf", "fourn_done/Factures en ERREUR/vide.pdf")]
+        [InlineData("BAK", "fourn/fac.pdf", "fourn/Factures en ERREUR/vide.pdf")] // not an invoice action: the file stays
         public void FacFournUploadsAndAppliesTheActionAfterUploadAndSetsRefusedAside(string action, string done, string refused)
         {
             Pair();
@@ -164,11 +165,31 @@ namespace LanteNo.Tests
             Write("fourn", "fac.pdf", "facture");
             Write("fourn", "vide.pdf", "");
 
-            SuiteEntrepriseManager.ExecuteSync("FACFOURN");
+            var sync = new Thread(() => SuiteEntrepriseManager.ExecuteSync("FACFOURN")) { IsBackground = true };
+            sync.Start();
+            Assert.True(sync.Join(TimeSpan.FromMinutes(1)));
 
-            Assert.Contains(Files("portal/factures"), f => f.EndsWith("/fac.pdf"));
+            Assert.Single(Files("portal/factures"), f => f.EndsWith("/fac.pdf"));
             var left = Files("fourn").Select(f => "fourn/" + f).Concat(Files("fourn_done").Select(f => "fourn_done/" + f));
             Assert.Equal(new[] { done, refused }.Where(f => f != null).OrderBy(f => f), left.OrderBy(f => f));
+        }
+
+        [Fact]
+        public void FacFournSendsTheInvoicesBesideOneLargerThanARequest()
+        {
+            Pair();
+            Settings(Url());
+            foreach (string name in new[] { "a.pdf", "b.pdf", "c.pdf" })
+                Write("fourn", name, "facture");
+            // The file listed first is made larger than the 10 MB that one request takes.
+            string big = GlobalSettings.GetFilesFromDirectory(Folder("fourn"))[0];
+            using (var stream = File.OpenWrite(big))
+                stream.SetLength(10 * 1024 * 1024 + 1);
+
+            SuiteEntrepriseManager.ExecuteSync("FACFOURN");
+
+            Assert.Equal(2, Files("portal/factures").Count(f => f.EndsWith(".pdf")));
+            Assert.Equal(new[] { Path.GetFileName(big) }, Files("fourn").Where(f => !f.Contains("/")));
         }
 
         [Fact]
