@@ -42,7 +42,7 @@ namespace LanteNoService
                     break;
                 default:
                     MyLogger.SetFichierLog("TOUT");
-                    MyLogger.InfoService("Synchronisation tout fichiers...");
+                    MyLogger.InfoService(typeSync == null ? "Synchronisation tout fichiers..." : "Synchronisation " + typeSync + " inconnue : aucun fichier synchronisé");
                     break;
             }
 
@@ -135,14 +135,14 @@ namespace LanteNoService
                             }
                             else if (Directory.Exists(pathAppData2))
                             {
-                                if (!dicoPathAppData.ContainsKey(pathFind))
+                                if (!dicoPathAppData.ContainsKey(pathAppData2))
                                 {
                                     dicoPathAppData.Add(pathAppData2, userDir);
                                 }
                                 else
                                 {
-                                    var existingUsername = dicoPathAppData[pathFind];
-                                    MyLogger.WarningService("WRN_01_KEY_ALREADY_EXISTS [pathAppData:" + pathFind + "] pour [username:" + userDir + "] [existingUsername:" + existingUsername + "]");
+                                    var existingUsername = dicoPathAppData[pathAppData2];
+                                    MyLogger.WarningService("WRN_01_KEY_ALREADY_EXISTS [pathAppData:" + pathAppData2 + "] pour [username:" + userDir + "] [existingUsername:" + existingUsername + "]");
                                 }
                             }
                         }
@@ -447,8 +447,7 @@ namespace LanteNoService
                         var compressedContents = Convert.FromBase64String(fichier.Contenu);
 
                         MyLogger.InfoService("Copie fichier " + cheminCompletFichierSource + " ...");
-                        SaveFileAs(ref cheminCompletFichierSource, compressedContents);
-                        if (GlobalSettings.LancerScriptPostTeletran)
+                        if (SaveFileAs(ref cheminCompletFichierSource, compressedContents) && GlobalSettings.LancerScriptPostTeletran)
                         {
                             lstFilesCopiedIntoFolderInDest.Add(cheminCompletFichierSource);
                         }
@@ -485,7 +484,7 @@ namespace LanteNoService
             }
         }
 
-        private static void SaveFileAs(ref string cheminComplet, byte[] input)
+        private static bool SaveFileAs(ref string cheminComplet, byte[] input)
         {
             try
             {
@@ -504,11 +503,13 @@ namespace LanteNoService
                     File.WriteAllBytes(cheminComplet, decompressed.ToArray());
                     MyLogger.InfoService("File created : " + cheminComplet);
                 }
+                return true;
             }
             catch (Exception ex)
             {
                 MyLogger.ErrorService("SaveFileAs > Erreur lors de la copie du fichier " + cheminComplet + " > " + ex.Message + " " + ex.StackTrace);
                 MyLogger.ErrorService(ex);
+                return false;
             }
         }
 
@@ -1545,7 +1546,7 @@ namespace LanteNoService
                 string fileName = Path.GetFileNameWithoutExtension(filepath);
                 if (fileName.Length > 200)
                 {
-                    fileName = fileName.Substring(190);
+                    fileName = fileName.Substring(0, 190);
                 }
                 string extension = Path.GetExtension(filepath);
                 int numero = 1;
