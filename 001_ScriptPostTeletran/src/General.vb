@@ -100,8 +100,9 @@ Public Module General
 
             End If
 
-            ' Splitting runs first and may delete the original; duplication reads that same path
-            ' afterwards.
+            ' Splitting runs first and may delete the original, so duplication gets the received
+            ' bytes read here, before it.
+            Dim contenuRecu As Byte() = If(Parametres.Dupli_DupliquerLesFichiers, File.ReadAllBytes(CheminCompletFichierDepart), Nothing)
             If (Parametres.Decoup_DecouperLesFichiers) Then
                 AddLog("Action basique paramétrée : Découpage")
                 ' au moins quel qu'il soit : CODA, extraits CFONB, extraits XML => Découpage
@@ -115,7 +116,7 @@ Public Module General
 
             If (Parametres.Dupli_DupliquerLesFichiers) Then
                 AddLog("Action basique paramétrée : Duplication")
-                TraitementPartieDuplication(CheminCompletFichierDepart, err)
+                TraitementPartieDuplication(CheminCompletFichierDepart, contenuRecu, err)
             End If
 
             If (Not String.IsNullOrEmpty(err)) Then
@@ -469,7 +470,7 @@ Public Module General
     ''' </summary>
     ''' <param name="FileName"></param>
     ''' <param name="err"></param>
-    Private Sub TraitementPartieDuplication(FileName As String, ByRef err As String)
+    Private Sub TraitementPartieDuplication(FileName As String, contenu As Byte(), ByRef err As String)
 
         Try
             If (Parametres.Dupli_DupliquerLesFichiers = False) Then
@@ -490,9 +491,8 @@ Public Module General
 
             AddLog("Extension du fichier dupliqué = '" & StrExtensionDupli & "'")
 
-            ' The file is read once, so every folder receives identical bytes. The content is
-            ' copied as is, with no re-encoding.
-            Dim contenu = IO.File.ReadAllBytes(FileName)
+            ' The caller read the file once, before splitting, so every folder receives identical
+            ' bytes. The content is copied as is, with no re-encoding.
 
             ' With no folder list set, this loop throws and the failure comes back through err;
             ' with an empty list nothing is written.
@@ -808,7 +808,7 @@ Public Module General
 
 
             'Sur certains fichiers XML on a des erreurs sur la lecture du XML (notamment sur des XML comportant des caractères spéciaux)
-            'Donc le plan B consiste à lire le contenu en string, supprimer ces caractères et sauvegarder puis travailler ensuite sur ce fichier
+            'Donc le plan B consiste à lire le contenu en string, supprimer ces caractères puis travailler ensuite sur ce contenu nettoyé (en mémoire)
             Dim dico As IDictionary(Of String, String) = Nothing
 
             Try
@@ -875,20 +875,15 @@ Public Module General
                     sw.Flush()
                     memStream.Position = 0
 
-                    ' Once this load succeeds, the next statement overwrites the input file on
-                    ' disk with the cleaned text. The StreamWriter default encodes that text as
-                    ' UTF-8 without BOM. Every later reload in this method, and every later step,
-                    ' sees the cleaned copy and not the received bytes.
+                    ' The StreamWriter default encodes the cleaned text as UTF-8 without BOM. The
+                    ' input file on disk is left as received: the reloads below for each IBAN read
+                    ' the cleaned copy kept in memStream.
                     doc.Load(memStream)
-
-                    ' ON RE-ECRIT LE FICHIER NETTOYE
-                    File.WriteAllBytes(FileName, memStream.ToArray())
 
                 Catch ex2 As Exception
                     AddLog($"ERROR {FileName} > Erreur lecture fichier après suppression accents > {ex.Message} {ex.StackTrace} ", EnumLevelLog.Error)
-                    ' When both reads fail, the outer handler only logs the error and the caller's
-                    ' dictionary stays as it was. The simple-mode caller then writes nothing, yet
-                    ' still goes on to its keep-or-delete step for the original.
+                    ' When both reads fail, the outer handler logs the error and rethrows it, so
+                    ' the callers write nothing and do not delete the original.
                     Throw
                 End Try
             End Try
@@ -933,7 +928,7 @@ Public Module General
                 ' deleted.
                 doc = New XmlDocument()
                 doc.XmlResolver = Nothing
-                doc.Load(FileName) ' on recharge le doc complet
+                doc.Load(New MemoryStream(memStream.ToArray())) ' on recharge le doc complet
 
                 documents = doc.SelectNodes(chemin, nsmanager)
 
@@ -982,6 +977,7 @@ Public Module General
 
         Catch ex As Exception
             AddLog("DecoupageXML > Erreur > " & ex.Message & ex.StackTrace, EnumLevelLog.Error)
+            Throw
         Finally
             If (Not sw Is Nothing) Then
                 sw.Dispose()

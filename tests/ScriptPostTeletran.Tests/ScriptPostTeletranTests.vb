@@ -132,14 +132,24 @@ Public Class ScriptPostTeletranTests
         Dim cfonbFichier = FichierCfonb(d, "rel.EXT")
         Dim xml = FichierXml(d, "camt.EXT", IbanA, IbanB)
         Dim xmlUnReleve = FichierXml(d, "un.EXT", IbanA)
-        Program.Main({cfonbFichier & "|" & xml & "|" & xmlUnReleve})
-        Assert.Equal({IbanA & "_camt.EXT", IbanB & "_camt.EXT", "rel_3000400001" & CompteA & ".EXT", "rel_3000400001" & CompteB & ".EXT", "un.EXT"}, Noms(d))
+        ' An XML file that cannot be read is not split, so it is kept.
+        Dim casse = Path.Combine(d, "casse.EXT")
+        File.WriteAllText(casse, "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbLf & "<Document>")
+        Program.Main({cfonbFichier & "|" & xml & "|" & xmlUnReleve & "|" & casse})
+        Assert.Equal({"casse.EXT", IbanA & "_camt.EXT", IbanB & "_camt.EXT", "rel_3000400001" & CompteA & ".EXT", "rel_3000400001" & CompteB & ".EXT", "un.EXT"}, Noms(d))
         Assert.Equal({Cfonb("01", CompteA), Cfonb("04", CompteA), Cfonb("07", CompteA)}, File.ReadAllLines(Path.Combine(d, "rel_3000400001" & CompteA & ".EXT")))
         Dim xa = File.ReadAllText(Path.Combine(d, IbanA & "_camt.EXT"))
         Assert.Contains("<IBAN>" & IbanA, xa)
         Assert.DoesNotContain(IbanB, xa)
         Assert.DoesNotContain(IbanA, File.ReadAllText(Path.Combine(d, IbanB & "_camt.EXT")))
         Assert.Contains(IbanA, File.ReadAllText(xmlUnReleve))
+        ' A file read only once cleaned (Latin-1 text under a UTF-8 declaration) is kept as received.
+        Ini("Decoup_chkDecouperLesFichiers", "True", "Decoup_ConserverFichierOrigine", "True")
+        Dim latin = FichierXml(NewDir(), "latin.EXT", IbanA, IbanB)
+        File.WriteAllText(latin, File.ReadAllText(latin).Replace("M1", "Relevé"), Encoding.GetEncoding(1252))
+        Dim recu = File.ReadAllBytes(latin)
+        General.ExecuterActionsModeService(latin)
+        Assert.Equal(recu, File.ReadAllBytes(latin))
     End Sub
 
     <Fact>
@@ -150,6 +160,12 @@ Public Class ScriptPostTeletranTests
         General.ExecuterActionsModeService(f)
         Assert.Equal(File.ReadAllBytes(f), File.ReadAllBytes(Path.Combine(d1, "rel.TXT")))
         Assert.Equal({"rel.TXT"}, Noms(d2))
+        ' Splitting first removes the original (not kept); the received file is still duplicated.
+        Ini("Decoup_chkDecouperLesFichiers", "True", "Dupli_chkDupliquer", "True", "ModeSimple_listBoxFolders", B64(d2))
+        Dim recu = File.ReadAllBytes(f)
+        General.ExecuterActionsModeService(f)
+        Assert.False(File.Exists(f))
+        Assert.Equal(recu, File.ReadAllBytes(Path.Combine(d2, "rel.EXT")))
     End Sub
 
     <Fact>
