@@ -664,10 +664,10 @@ Public Module General
             End If
 
             Dim strFileOutput As String = Path.GetFileNameWithoutExtension(FileName)
-            ' The output name template is elts.txtNomFichierDestination. When it is empty, the
-            ' input's base name is stored back into elts and used instead.
-            If String.IsNullOrEmpty(elts.txtNomFichierDestination) Then elts.txtNomFichierDestination = Path.GetFileNameWithoutExtension(FileName)
-            strFileOutput = GetNomFichierDestinationWithParametresDynamiques(elts.txtNomFichierDestination, elts.cboListeComptes, elts)
+            ' The output name template is the name the caller passes (the typed template only
+            ' when its box is checked). When it is empty, the input's base name is used instead.
+            If String.IsNullOrEmpty(NomFichierSansExtensionPP) Then NomFichierSansExtensionPP = Path.GetFileNameWithoutExtension(FileName)
+            strFileOutput = GetNomFichierDestinationWithParametresDynamiques(NomFichierSansExtensionPP, elts.cboListeComptes, elts)
 
             Dim lines() As String = File.ReadAllLines(FileName)
             Dim listeCompte As List(Of String) = General.GetListeCompteFromNomListe(elts.cboListeComptes)
@@ -765,7 +765,7 @@ Public Module General
                     End If
 
                     Dim strNomFichier As String = strFileOutput
-                    If Not String.IsNullOrEmpty(elts.txtNomFichierDestination) Then
+                    If Not String.IsNullOrEmpty(NomFichierSansExtensionPP) Then
                         ' Only a template containing [&NC] gives one file per account. Without it,
                         ' every kept line of every account lands in the same file. The template is
                         ' never empty here, because it was defaulted above.
@@ -943,7 +943,7 @@ Public Module General
                 Dim IbanDuCompteTraite As String = String.Empty
 
                 For Each node As XmlNode In documents
-                    IbanDuCompteTraite = node.InnerText
+                    IbanDuCompteTraite = Replace(node.InnerText, " ", "")
 
                     ' Climbs IBAN, then Id, then Acct, to reach the Stmt or Ntfctn element holding
                     ' it. That whole element is removed from its parent, so each output keeps the
@@ -1129,8 +1129,8 @@ Public Module General
 
                     Dim isChaineTrouveeSurLigneDeFichier As Boolean = False
                     For Each chaine In listeCompteFromCbo
-                        ' This per-IBAN test is case-sensitive, unlike the presence check above.
-                        If IbanFichier.Contains(chaine) Then
+                        ' This per-IBAN test ignores case, like the presence check above.
+                        If IbanFichier.ToLower.Contains(chaine.ToLower) Then
                             isChaineTrouveeSurLigneDeFichier = True
                             AddLog("L'IBAN '" & IbanFichier & "' appartient à la liste des comptes à exclure '" & listeCompte & "'")
                             Exit For
@@ -1152,7 +1152,7 @@ Public Module General
                     Dim IbanDuCompteTraite As String = String.Empty
 
                     For Each node As XmlNode In documents
-                        IbanDuCompteTraite = node.InnerText
+                        IbanDuCompteTraite = Replace(node.InnerText, " ", "")
 
                         Dim cAccount As XmlNode = node.ParentNode.ParentNode.ParentNode ' noeud de l'extrait contenant l'IBAN
 
@@ -1190,7 +1190,7 @@ Public Module General
 
                     Dim isChaineTrouveeSurLigneDeFichier As Boolean = False
                     For Each chaine In listeCompteFromCbo
-                        If IbanFichier.Contains(chaine) Then
+                        If IbanFichier.ToLower.Contains(chaine.ToLower) Then
                             isChaineTrouveeSurLigneDeFichier = True
                             AddLog("L'IBAN '" & IbanFichier & "' appartient à la liste des comptes '" & listeCompte & "'")
                             Exit For
@@ -1209,7 +1209,7 @@ Public Module General
                     Dim IbanDuCompteTraite As String = String.Empty
 
                     For Each node As XmlNode In documents
-                        IbanDuCompteTraite = node.InnerText
+                        IbanDuCompteTraite = Replace(node.InnerText, " ", "")
 
                         Dim cAccount As XmlNode = node.ParentNode.ParentNode.ParentNode ' noeud de l'extrait contenant l'IBAN
 
@@ -1360,18 +1360,18 @@ Public Module General
 
                 Dim isConditionRemplie As Boolean = False
 
-                ' Both handlers receive the caller's existence flag by reference. The global
-                ' handler only ever sets it to True, when its condition matches. The file-scan
-                ' handler clears it on entry and sets it again only after it has written output.
-                ' So after the loop, whether the service entry point skips simple mode can depend
-                ' on the last file-scan action.
+                ' The global handler receives the caller's existence flag by reference and only
+                ' ever sets it to True, when its condition matches. The file-scan handler clears
+                ' its flag on entry, so it gets one of its own: a file-scan action cannot undo the
+                ' existence flag, and simple mode stays skipped once custom actions exist.
+                Dim isParcoursEffectue As Boolean = False
                 If action.Global_rbActionGlobalesSurFichier Then
                     ' Intégration avec duplication, découpage, renommage, suppression, etc ...
                     TraitementPartiePersonnalisee_ActionsGlobales(isConditionRemplie, CheminCompletFichier, action, isActionPersonnaliseeExistante)
 
                 ElseIf action.Global_rbActionParcoursFichier Then
                     ' Intégration avec gestion des extraits de compte
-                    TraitementPartiePersonnalisee_ParcoursFichier(isConditionRemplie, CheminCompletFichier, action, isActionPersonnaliseeExistante)
+                    TraitementPartiePersonnalisee_ParcoursFichier(isConditionRemplie, CheminCompletFichier, action, isParcoursEffectue)
                 End If
 
                 ' This records a matched condition, not a successful write.

@@ -199,6 +199,15 @@ Public Class ScriptPostTeletranTests
         Assert.Equal({"0 en-tete 1", "2 mouvement 1", "9 fin 1"}, File.ReadAllLines(Path.Combine(dest, nom & "_001.TXT")))
         Assert.Equal({"0 en-tete 2", "9 fin 2"}, File.ReadAllLines(Path.Combine(dest, nom & "_002.TXT")))
         Assert.Equal(2, Noms(dest).Length)
+        ' A matched rule followed by a file-scan rule that does not match: simple mode stays off.
+        Dim simple = NewDir()
+        Ini("Dupli_chkDupliquer", "True", "ModeSimple_listBoxFolders", B64(simple))
+        Regles(New ElementsFormAjoutPerso With {.Global_rbActionGlobalesSurFichier = True, .cboCondition = "L'extension est", .txtCondition = "COD",
+                   .chkRenommerExtension = True, .txtRenommageExtension = "bis", .rbAction = "", .chkConserverFichierOrigine = True},
+               RegleParcours(New ElementsFormParcoursFichier With {.cboListeComptes = "L1"}))
+        General.ExecuterActionsModeService(Path.Combine(d, "copie.COD"))
+        Assert.Equal({"copie.BIS", "copie.COD"}, Noms(d))
+        Assert.Empty(Noms(simple))
     End Sub
 
     <Fact>
@@ -220,6 +229,11 @@ Public Class ScriptPostTeletranTests
         Regles(RegleParcours(elts))
         General.ExecuterActionsModeService(f)
         Assert.Equal({Cfonb("01", CompteA), Cfonb("04", CompteA), Cfonb("07", CompteA)}, File.ReadAllLines(sortie))
+        ' Name box unchecked: the typed template is not used, the file keeps its name.
+        elts.chkNomFichierDestination = False
+        Regles(RegleParcours(elts))
+        General.ExecuterActionsModeService(f)
+        Assert.Equal({Path.GetFileName(sortie), "rel.TXT"}, Noms(dest))
     End Sub
 
     <Fact>
