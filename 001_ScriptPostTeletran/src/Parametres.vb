@@ -225,7 +225,7 @@ Public Class Parametres
         Get
             Dim fileIni As New FileIni
             ' Compared case-insensitively with file names without extension; an empty value
-            ' matches every name.
+            ' leaves no name out.
             Dim valeur As String = fileIni.Read("ScanFolder_txtSuffixeFichiersDecoupes", "")
             Return valeur
         End Get

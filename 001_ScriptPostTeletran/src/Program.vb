@@ -63,15 +63,14 @@ Public Class Program
                         General.AddLog("Dossiers paramétrés = " & String.Join(",", listeFichiersATraiter.ToArray), General.EnumLevelLog.Info)
                         'Scan de chaque dossier
                         For Each dossier In listeFichiersATraiter
-                            ' With an empty suffix setting every name ends with it, so all files
-                            ' are skipped. An empty folder entry makes GetFiles throw, which ends
-                            ' the whole run through the outer Catch.
+                            ' An empty suffix setting skips no file. An empty folder entry makes
+                            ' GetFiles throw, which ends the whole run through the outer Catch.
                             General.AddLog("Analyse du dossier " & dossier, General.EnumLevelLog.Info)
                             'Récup de tous les fichiers du dossier + sous dossiers qui correspondent à l'extension renseignée
                             For Each fichier In System.IO.Directory.GetFiles(dossier, Parametres.ScanFolder_txtExtensionToScan, SearchOption.AllDirectories)
                                 'Verif si le fichier ne se termine pas déjà par le suffixe des fichiers découpés
 
-                                If Path.GetFileNameWithoutExtension(fichier).ToLower.EndsWith(Parametres.ScanFolder_txtSuffixeFichiersDecoupes.ToLower) Then
+                                If Parametres.ScanFolder_txtSuffixeFichiersDecoupes <> "" AndAlso Path.GetFileNameWithoutExtension(fichier).ToLower.EndsWith(Parametres.ScanFolder_txtSuffixeFichiersDecoupes.ToLower) Then
                                     General.AddLog("Le fichier " & Path.GetFileName(fichier) & " se termine par " & Parametres.ScanFolder_txtSuffixeFichiersDecoupes & ", il ne sera donc pas traité", General.EnumLevelLog.Info)
                                 Else
                                     'On ajoute dans la collection 
@@ -83,8 +82,7 @@ Public Class Program
                             Next
 
                         Next
-                        ' If no file is found this is "", and Split then yields one empty entry
-                        ' that is still passed to ExecuterActionsModeService.
+                        ' If no file is found this is "", which the Split below turns into no entry.
                         Dim listeFichiersConcatenesDansLeMemeArgumentEnTantQueString As String = String.Join("|", listeFichiersArgATraiter.ToArray)
                         General.AddLog("Fichiers à traiter = " & listeFichiersConcatenesDansLeMemeArgumentEnTantQueString, General.EnumLevelLog.Info)
                         args(0) = listeFichiersConcatenesDansLeMemeArgumentEnTantQueString
@@ -95,7 +93,7 @@ Public Class Program
                     General.AddLog("Argument = " & fichiers, General.EnumLevelLog.Info)
 
                     ' Only args(0) is read; any further arguments are logged but ignored.
-                    For Each fichier In fichiers.Split("|"c)
+                    For Each fichier In fichiers.Split({"|"c}, StringSplitOptions.RemoveEmptyEntries)
                         General.AddLog("Traitement du fichier " & fichier & " ...", General.EnumLevelLog.Info)
 
                         ' Each file has its own Try, so a failing file is logged and the remaining

@@ -268,6 +268,10 @@ Public Class ScriptPostTeletranTests
             "Dupli_chkDupliquer", "True", "ModeSimple_listBoxFolders", B64(dest))
         Program.Main({"f"})
         Assert.Equal({"rel.EXT"}, Noms(dest))
+        ' With no suffix set, no file is left out.
+        Call New FileIni().Write("ScanFolder_txtSuffixeFichiersDecoupes", "")
+        Program.Main({"f"})
+        Assert.Equal({"deja_cut.EXT", "rel.EXT"}, Noms(dest))
     End Sub
 
     <Fact>
