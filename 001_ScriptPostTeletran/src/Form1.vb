@@ -135,10 +135,9 @@ Public Class Form1
             fichier.Write(divers_txtNouveauDossier.Name, divers_txtNouveauDossier.Text)
             lblResult.Visible = True
 
-            ' Timer1 is declared WithEvents, so the new instance is picked up by the Handles
-            ' clause of Timer1_Tick. That handler hides lblResult after 3000 ms and stops the
-            ' timer.
-            Timer1 = New Timer() With {.Interval = 3000} ' 3 secondes
+            ' Stopping first restarts the 3000 ms count of the designer's Timer1 on each save.
+            ' Timer1_Tick then hides lblResult and stops the timer.
+            Timer1.Stop()
             Timer1.Start()
 
         Catch ex As Exception
@@ -491,7 +490,7 @@ Public Class Form1
                     ' rule is described without a header.
                     If tempDatatableFichiers IsNot Nothing AndAlso tempDatatableFichiers.Rows.Count > 1 Then
                         nbRegles = True
-                    ElseIf tempDatatableFichiers.Rows.Count = 0 Then
+                    ElseIf tempDatatableFichiers Is Nothing OrElse tempDatatableFichiers.Rows.Count = 0 Then
                         tempDatatableFichiers = New DataTable
                     End If
 
@@ -561,13 +560,13 @@ Public Class Form1
 
                 ' Liste des actions
                 If Perso_dgv.Columns.Count = 0 Then
-                    Dim colTempPriorite As New DataGridViewColumn
+                    Dim colTempPriorite As New DataGridViewTextBoxColumn
                     colTempPriorite.Name = "Priorité"
                     colTempPriorite.HeaderText = "Priorité"
                     Perso_dgv.Columns.Add(colTempPriorite)
 
                     ' Colonne qui va contenir les sources ou destinations
-                    Dim colAction As New DataGridViewColumn
+                    Dim colAction As New DataGridViewTextBoxColumn
                     colAction.Name = "Action"
                     colAction.HeaderText = "Action"
                     Perso_dgv.Columns.Add(colAction)
@@ -827,8 +826,8 @@ Public Class Form1
     Private Sub ListeCompte_sbModifier_Click(sender As Object, e As EventArgs) Handles ListeCompte_sbModifier.Click
         If ListeCompte_dgv.SelectedCells.Count > 0 Then
 
-            Dim rowSelected As Int32 = ListeCompte_dgv.SelectedCells.Item(0).RowIndex
-            Dim tempDr As DataRow = dtListeCompte.Rows(rowSelected)
+            ' The grid can be sorted by name, so the table row is taken from the grid row.
+            Dim tempDr As DataRow = CType(ListeCompte_dgv.SelectedCells.Item(0).OwningRow.DataBoundItem, DataRowView).Row
             Dim makeFrom As String = CStr(tempDr(0))
             Dim listing As String = CStr(tempDr(1))
             Using func As New FormListeCompte(makeFrom, listing)
@@ -844,8 +843,8 @@ Public Class Form1
                         dtListeCompte.Columns.Add("Nom")
                         dtListeCompte.Columns.Add("Liste")
                     End If
-                    dtListeCompte.Rows(rowSelected)(0) = newElement.Nom
-                    dtListeCompte.Rows(rowSelected)(1) = newElement.ListeCompte
+                    tempDr(0) = newElement.Nom
+                    tempDr(1) = newElement.ListeCompte
                     SauvegarderListeCompte(dtListeCompte)
 
                     RefreshGrilleListeCompte()
@@ -878,10 +877,12 @@ Public Class Form1
             Dim msg = MessageBox.Show(msgConfirmation, "Supprimer", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
             If msg = DialogResult.Yes Then
 
+                ' Grid rows are removed from the last one up, through the table row each shows
+                ' (the grid can be sorted by name).
                 listRowIndex.Sort()
                 listRowIndex.Reverse()
                 For Each rowIndex As Int32 In listRowIndex
-                    dtListeCompte.Rows.RemoveAt(rowIndex)
+                    dtListeCompte.Rows.Remove(CType(ListeCompte_dgv.Rows(rowIndex).DataBoundItem, DataRowView).Row)
                 Next
                 ' List changes are saved at once through SauvegarderListeCompte.
                 SauvegarderListeCompte(dtListeCompte)

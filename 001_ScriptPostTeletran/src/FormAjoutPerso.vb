@@ -720,7 +720,7 @@ Public Class FormAjoutPerso
 
                     Dim showAction As Boolean = False
                     If Me.Parcours_dgv IsNot Nothing Then
-                        Dim dt As DataTable = General.DeserializeStringToDatatable(Me.Parcours_dgv)
+                        Dim dt As DataTable = If(General.DeserializeStringToDatatable(Me.Parcours_dgv), New DataTable)
                         Dim iAction As Int32 = 0
                         ' Headers are used only with two or more actions. For example, 1 row gives
                         ' "…, pour la liste des comptes 'X' (…)", while 2 rows give "[ACTION 1]"

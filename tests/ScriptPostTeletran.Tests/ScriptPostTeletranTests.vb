@@ -277,10 +277,12 @@ Public Class ScriptPostTeletranTests
     <Fact>
     Public Sub FenetreDeParametrageEnregistreEtRemontreSesValeurs()
         Ini("ModeSimple_listBoxFolders", B64("/data/a|/data/b"))
-        Regles(New ElementsFormAjoutPerso With {.Global_rbActionGlobalesSurFichier = True, .cboCondition = "L'extension est", .txtCondition = "EXT", .chkDecoupage = True, .rbAction = ""})
+        ' The first rule (file scan) has no sub-rule table; the rules are all still listed.
+        Regles(New ElementsFormAjoutPerso With {.Global_rbActionParcoursFichier = True, .Parcours_chkExtension = True, .Parcours_txtExtension = "EXT"},
+               New ElementsFormAjoutPerso With {.Global_rbActionGlobalesSurFichier = True, .cboCondition = "L'extension est", .txtCondition = "EXT", .chkDecoupage = True, .rbAction = ""})
         Using frm As New Form1
             Appeler(frm, "ChargerForm")
-            Assert.Equal(1, LignesRegles(frm))
+            Assert.Equal(2, LignesRegles(frm))
             Ctl(frm, "Dupli_chkDupliquer").Checked = True
             Ctl(frm, "Decoup_chkModifierExtensionFichiersDecoupes").Checked = True
             Ctl(frm, "Decoup_txtExtension").Text = "txt"
@@ -299,7 +301,36 @@ Public Class ScriptPostTeletranTests
             Assert.Equal("txt", Ctl(frm, "Decoup_txtExtension").Text)
             Assert.Equal("_fin", Ctl(frm, "ScanFolder_txtSuffixeFichiersDecoupes").Text)
             Assert.True(Ctl(frm, "divers_rbSupprimerFichier").Checked)
-            Assert.Equal(1, LignesRegles(frm))
+            Assert.Equal(2, LignesRegles(frm))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ListeDeComptesModifieeDansLaGrilleTrieeParNom()
+        Ini()
+        Dim dt As New DataTable("dtListeCompte")
+        dt.Columns.Add("Nom")
+        dt.Columns.Add("Liste")
+        dt.Rows.Add("B", CompteB)
+        dt.Rows.Add("A", CompteA)
+        General.SauvegarderListeCompte(dt)
+        Using frm As New Form1
+            Appeler(frm, "ChargerForm")
+            Dim grille As DataGridView = Ctl(frm, "ListeCompte_dgv")
+            grille.Sort(grille.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
+            grille.CurrentCell = grille.Rows(0).Cells(0)
+            ' The edit dialog, answered by a timer, opens on the list shown first once sorted.
+            Dim ouverte As String = Nothing
+            Dim t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   t.Stop()
+                                   Dim dlg = Application.OpenForms.OfType(Of FormListeCompte)().Single()
+                                   ouverte = Ctl(dlg, "txtNomListe").Text
+                                   Appeler(dlg, "sbEnregistrer_Click", Nothing, Nothing)
+                               End Sub
+            t.Start()
+            Appeler(frm, "ListeCompte_sbModifier_Click", Nothing, Nothing)
+            Assert.Equal("A", ouverte)
         End Using
     End Sub
 
