@@ -74,9 +74,9 @@ Public Class FormAjoutPerso
                 End Select
 
                 ' Folders are stored joined by "###", so a folder code must not contain that
-                ' separator. An empty stored value gives one empty entry, which the existence
-                ' check at save passes over.
-                For Each dossier As String In .rtbDossiers.Split(New String() {"###"}, StringSplitOptions.None)
+                ' separator. An empty stored value gives no entry, so moving or copying still
+                ' asks for a folder at save.
+                For Each dossier As String In .rtbDossiers.Split(New String() {"###"}, StringSplitOptions.RemoveEmptyEntries)
                     Me.rtbDossiers.Items.Add(dossier)
                 Next dossier
             Else
@@ -322,7 +322,7 @@ Public Class FormAjoutPerso
                     row("DossierDestination") = elements.txtDossierDestination
                 Else
                     ' ToString recognises the "Inchangé" and "Inchangée" placeholders by their
-                    ' exact text, so the name and extension placeholders must keep that wording.
+                    ' exact text, so the folder, name and extension placeholders keep that wording.
                     row("DossierDestination") = "Inchangé"
                 End If
                 If elements.chkNomFichierDestination Then
@@ -748,7 +748,7 @@ Public Class FormAjoutPerso
                             str &= " (" & liste & ")"
                             sSeparator = ", "
 
-                            If Not String.IsNullOrEmpty(dossierDest) Then
+                            If Not String.IsNullOrEmpty(dossierDest) AndAlso Not dossierDest = "Inchangé" Then
                                 str &= sSeparator & "écrire dans le dossier '" & dossierDest & "'"
                             Else
                                 str &= sSeparator & "écrire dans le dossier de départ"

@@ -358,5 +358,11 @@ Public Class ScriptPostTeletranTests
                 Assert.Equal(regle.ToString(), frm.Tag.ToString())
             End Using
         Next
+        ' A rule saved without folders reloads with none, so moving or copying still asks for one.
+        Dim sansDossier As New ElementsFormAjoutPerso With {.Global_rbActionGlobalesSurFichier = True, .cboCondition = "L'extension est", .txtCondition = "EXT",
+            .chkRenommerExtension = True, .txtRenommageExtension = "TXT", .rbAction = "", .rtbDossiers = ""}
+        Using frm As New FormAjoutPerso(General.SerializeObjectToXML(sansDossier, GetType(ElementsFormAjoutPerso)))
+            Assert.Empty(CType(Ctl(frm, "rtbDossiers"), ListBox).Items)
+        End Using
     End Sub
 End Class
