@@ -40,9 +40,9 @@ Public Class GlobalSettings
 
     Public Shared Function CheckPatternFilename(pattern As String, filename As String) As Boolean
         Dim regularExpression As New System.Text.RegularExpressions.Regex(Convert.ToString("^") & pattern & "$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-        ' Only a '*' after the first character is widened to a run of characters excluding the
-        ' listed punctuation. Otherwise the pattern is used as a regular expression as it stands.
-        If pattern.IndexOf("*"c) > 0 Then
+        ' Every '*', the first character included, is widened to a run of characters excluding
+        ' the listed punctuation. Otherwise the pattern is used as a regular expression as it stands.
+        If pattern.IndexOf("*"c) >= 0 Then
             regularExpression = New System.Text.RegularExpressions.Regex("^" & pattern.Replace("*", "[^\%\/\\\&\?\,\'\;\:\!\-]*") & "$", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
         End If
         Return regularExpression.IsMatch(filename)

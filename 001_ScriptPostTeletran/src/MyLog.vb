@@ -62,8 +62,9 @@ Public Class MyLog
         End If
         [Error]($"BASE_EX : {e.Message} {e.StackTrace}")
         i += 1
-        For Each oException As Exception In GetInnerExceptions(e)
+        For Each oException As Exception In GetInnerExceptions(e).Skip(1)
             [Error]($"INNER_EX {i} : {oException.Message} {oException.StackTrace}")
+            i += 1
         Next
     End Sub
 
@@ -112,7 +113,7 @@ Public Class MyLog
         If objObject Is Nothing Then
             Return ""
 
-        ElseIf objObject = System.DBNull.Value Then
+        ElseIf IsDBNull(objObject) Then
 
             If blnUseNothing Then
                 Return Nothing
