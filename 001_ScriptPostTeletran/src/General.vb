@@ -315,9 +315,9 @@ Public Module General
     Public Function StreamToString(s As Stream)
         Try
             s.Position = 0
-            ' Decodes as code page 1252 whatever encoding the XML declares. Disposing the reader
-            ' also closes s.
-            Using sr As StreamReader = New StreamReader(s, Encoding.GetEncoding(1252))
+            ' Decodes as code page 1252 whatever encoding the XML declares, a BOM included, so a
+            ' code page 1252 writer gives back the saved bytes. Disposing the reader also closes s.
+            Using sr As StreamReader = New StreamReader(s, Encoding.GetEncoding(1252), False)
                 Return sr.ReadToEnd()
             End Using
         Catch ex As Exception
@@ -425,10 +425,11 @@ Public Module General
                         Try
                             AddLog("Duplication du fichier découpé ...")
 
-                            ' This writer uses the StreamWriter default, UTF-8 without BOM, and
-                            ' not code page 1252 as in the branch without folders. An existing
-                            ' file is overwritten.
-                            Using sw As New StreamWriter(cheminFichierDecoupe, False)
+                            ' A CFONB text is written in UTF-8 without BOM, not code page 1252 as
+                            ' in the branch without folders; an XML text, held byte for byte as
+                            ' code page 1252, goes back in code page 1252. An existing file is
+                            ' overwritten.
+                            Using sw As New StreamWriter(cheminFichierDecoupe, False, If(isXML(FileName), Encoding.GetEncoding(1252), New UTF8Encoding(False)))
                                 For Each ligne As String In fichier.Value
                                     sw.WriteLine(ligne)
                                 Next
@@ -900,7 +901,8 @@ Public Module General
             ' S'il y a un seul extrait de compte, on ne fait rien (pas de découpage possible), on sort
             If nbExtraits <= 1 Then
                 AddLog("Nombre d'extraits = " & nbExtraits & " => Découpage XML non nécessaire")
-                Dim lines() As String = File.ReadAllLines(FileName)
+                ' Read byte for byte in code page 1252, a BOM included, like the split documents below.
+                Dim lines() As String = Regex.Split(Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(FileName)).TrimEnd(ControlChars.Cr, ControlChars.Lf), "\r?\n|\r")
                 For Each l In lines
                     AddToDictionary(dicFichiers, Path.Combine(Path.GetDirectoryName(FileName), strNomFichierSansExtension & ExtensionFichierDecoupe), l)
                 Next
@@ -1828,8 +1830,9 @@ Public Module General
             Dim lignesDeFichier As New List(Of String)
             Dim nomCompletFichier As String
             ' The content is re-read as text and later written in code page 1252 with CRLF
-            ' endings. The output bytes can therefore differ from the original's.
-            Dim lines() As String = File.ReadAllLines(CheminCompletFichier)
+            ' endings. The output bytes can therefore differ from the original's; an XML file is
+            ' read byte for byte in code page 1252, so only its line endings can.
+            Dim lines() As String = If(isXML(CheminCompletFichier), Regex.Split(Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(CheminCompletFichier)).TrimEnd(ControlChars.Cr, ControlChars.Lf), "\r?\n|\r"), File.ReadAllLines(CheminCompletFichier))
 
             For i As Integer = 0 To lines.Length - 1
                 Dim line As String = lines(i)

@@ -150,6 +150,14 @@ Public Class ScriptPostTeletranTests
         Dim recu = File.ReadAllBytes(latin)
         General.ExecuterActionsModeService(latin)
         Assert.Equal(recu, File.ReadAllBytes(latin))
+        ' A UTF-8 camt's accented letters come out as UTF-8, split or not.
+        Ini("Decoup_chkDecouperLesFichiers", "True")
+        Dim dAccent = NewDir()
+        For Each f In {FichierXml(dAccent, "deux.EXT", IbanA, IbanB), FichierXml(dAccent, "un.EXT", IbanA)}
+            File.WriteAllText(f, File.ReadAllText(f).Replace("M1", "Relevé"))
+            General.ExecuterActionsModeService(f)
+        Next
+        Assert.Equal(3, Directory.GetFiles(dAccent).Count(Function(f) File.ReadAllText(f).Contains("<MsgId>Relevé</MsgId>")))
     End Sub
 
     <Fact>
@@ -208,6 +216,12 @@ Public Class ScriptPostTeletranTests
         General.ExecuterActionsModeService(Path.Combine(d, "copie.COD"))
         Assert.Equal({"copie.BIS", "copie.COD"}, Noms(d))
         Assert.Empty(Noms(simple))
+        ' A UTF-8 camt moved without split keeps its accented letters.
+        Dim camt = FichierXml(NewDir(), "camt.EXT", IbanA)
+        File.WriteAllText(camt, File.ReadAllText(camt).Replace("M1", "Relevé"))
+        Regles(New ElementsFormAjoutPerso With {.Global_rbActionGlobalesSurFichier = True, .cboCondition = "L'extension est", .txtCondition = "EXT", .rbAction = "Déplacer", .rtbDossiers = dest})
+        General.ExecuterActionsModeService(camt)
+        Assert.Contains("<MsgId>Relevé</MsgId>", File.ReadAllText(Path.Combine(dest, "camt.EXT")))
     End Sub
 
     <Fact>
