@@ -28,7 +28,7 @@ namespace LanteNoDll
             using (AesCryptoServiceProvider AesCryptoServiceProvider = new AesCryptoServiceProvider())
             {
                 AesCryptoServiceProvider.KeySize = Key.Length * 8;
-                AesCryptoServiceProvider.BlockSize = Key.Length * 8 / 2;
+                AesCryptoServiceProvider.BlockSize = 128;
 
                 AesCryptoServiceProvider.Key = Key;
                 AesCryptoServiceProvider.IV = IV;
@@ -71,7 +71,7 @@ namespace LanteNoDll
             using (AesCryptoServiceProvider AesCryptoServiceProvider = new AesCryptoServiceProvider())
             {
                 AesCryptoServiceProvider.KeySize = Key.Length * 8;
-                AesCryptoServiceProvider.BlockSize = Key.Length * 8 / 2;
+                AesCryptoServiceProvider.BlockSize = 128;
 
                 AesCryptoServiceProvider.Key = Key;
                 AesCryptoServiceProvider.IV = IV;
@@ -111,21 +111,21 @@ namespace LanteNoDll
                 throw new ArgumentNullException("Key");
             }
 
-            byte[] IV = new byte[Key.Length / 2];
-            Array.Copy(Key, IV, IV.Length);
+            byte[] IV = new byte[16];
+            Array.Copy(cipherText, IV, IV.Length);
 
             string plaintext = null;
             using (AesManaged AesManaged = new AesManaged())
             {
                 AesManaged.KeySize = Key.Length * 8;
-                AesManaged.BlockSize = Key.Length / 2 * 8;
+                AesManaged.BlockSize = 128;
 
                 AesManaged.Key = Key;
                 AesManaged.IV = IV;
 
                 ICryptoTransform decryptor = AesManaged.CreateDecryptor(AesManaged.Key, AesManaged.IV);
 
-                using (MemoryStream msDecrypt = new MemoryStream(cipherText))
+                using (MemoryStream msDecrypt = new MemoryStream(cipherText, IV.Length, cipherText.Length - IV.Length))
                 {
                     using (CryptoStream csDecrypt = new CryptoStream(msDecrypt, decryptor, CryptoStreamMode.Read))
                     {
@@ -152,15 +152,18 @@ namespace LanteNoDll
                 throw new ArgumentNullException("Key");
             }
 
-            byte[] IV = new byte[Key.Length / 2];
-            Array.Copy(Key, IV, IV.Length);
+            byte[] IV = new byte[16];
+            using (RNGCryptoServiceProvider rng = new RNGCryptoServiceProvider())
+            {
+                rng.GetBytes(IV);
+            }
 
             byte[] result;
 
             using (AesManaged AesManaged = new AesManaged())
             {
                 AesManaged.KeySize = Key.Length * 8;
-                AesManaged.BlockSize = Key.Length / 2 * 8;
+                AesManaged.BlockSize = 128;
 
                 AesManaged.Key = Key;
                 AesManaged.IV = IV;
@@ -169,6 +172,7 @@ namespace LanteNoDll
 
                 using (MemoryStream ms = new MemoryStream())
                 {
+                    ms.Write(IV, 0, IV.Length);
                     using (CryptoStream cs = new CryptoStream(ms, encryptor, CryptoStreamMode.Write))
                     {
                         using (StreamWriter sw = new StreamWriter(cs))
@@ -204,7 +208,7 @@ namespace LanteNoDll
             using (RijndaelManaged RijndaelManaged = new RijndaelManaged())
             {
                 RijndaelManaged.KeySize = Key.Length * 8;
-                RijndaelManaged.BlockSize = Key.Length / 2 * 8;
+                RijndaelManaged.BlockSize = 128;
 
                 RijndaelManaged.Key = Key;
                 RijndaelManaged.IV = IV;
@@ -247,7 +251,7 @@ namespace LanteNoDll
             using (RijndaelManaged RijndaelManaged = new RijndaelManaged())
             {
                 RijndaelManaged.KeySize = Key.Length * 8;
-                RijndaelManaged.BlockSize = Key.Length / 2 * 8;
+                RijndaelManaged.BlockSize = 128;
 
                 RijndaelManaged.Key = Key;
                 RijndaelManaged.IV = IV;
@@ -291,7 +295,7 @@ namespace LanteNoDll
             using (Aes aes = Aes.Create())
             {
                 aes.KeySize = Key.Length * 8;
-                aes.BlockSize = Key.Length / 2 * 8;
+                aes.BlockSize = 128;
 
                 aes.Key = Key;
                 aes.IV = IV;
@@ -334,7 +338,7 @@ namespace LanteNoDll
             using (Aes aes = Aes.Create())
             {
                 aes.KeySize = Key.Length * 8;
-                aes.BlockSize = Key.Length / 2 * 8;
+                aes.BlockSize = 128;
 
                 aes.Key = Key;
                 aes.IV = IV;
