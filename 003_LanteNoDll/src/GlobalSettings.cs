@@ -164,7 +164,7 @@ namespace LanteNoDll
                 else if (ln.ToUpper().Contains("LAST_NOTIFICATION="))
                 {
                     DateTime val;
-                    if (DateTime.TryParse(ln.Split('=')[1], out val))
+                    if (DateTime.TryParseExact(ln.Split('=')[1], "dd/MM/yyyy", null, System.Globalization.DateTimeStyles.None, out val))
                         lastNotification = val.Date;
                 }
                 else if (ln.ToUpper().Contains("IS_SYNCHRO="))
@@ -201,19 +201,19 @@ namespace LanteNoDll
                 }
                 else if (ln.ToUpper().Contains("FOLDER_AFTER_UPLOAD="))
                 {
-                    folderAfterUpload = ln.Split('=')[1];
+                    folderAfterUpload = ln.Split(new char[] { '=' }, 2)[1];
                 }
                 else if (ln.ToUpper().Contains("FOLDER_AFTER_FACFOURN_UPLOAD="))
                 {
-                    folderAfterUploadFacFourn = ln.Split('=')[1];
+                    folderAfterUploadFacFourn = ln.Split(new char[] { '=' }, 2)[1];
                 }
                 else if (ln.ToUpper().Contains("FOLDER_AFTER_FACCLIENT_UPLOAD="))
                 {
-                    folderAfterUploadFacClient = ln.Split('=')[1];
+                    folderAfterUploadFacClient = ln.Split(new char[] { '=' }, 2)[1];
                 }
                 else if (ln.ToUpper().Contains("PROXY_URL="))
                 {
-                    UrlProxy = ln.Split('=')[1];
+                    UrlProxy = ln.Split(new char[] { '=' }, 2)[1];
                 }
                 else if (ln.ToUpper().Contains("PROXY_PORT="))
                 {
@@ -221,11 +221,11 @@ namespace LanteNoDll
                 }
                 else if (ln.ToUpper().Contains("URL="))
                 {
-                    UrlServerSeo = ln.Split('=')[1];
+                    UrlServerSeo = ln.Split(new char[] { '=' }, 2)[1];
                 }
                 else if (ln.ToUpper().Contains("MAIL_USER_SEO="))
                 {
-                    EmailUserSeo = ln.Split('=')[1];
+                    EmailUserSeo = ln.Split(new char[] { '=' }, 2)[1];
                 }
                 else if (ln.ToUpper().Contains("DATE_APPAIRAGE="))
                 {
@@ -233,7 +233,7 @@ namespace LanteNoDll
                 }
                 else if (ln.ToUpper().Contains("PATH_SCRIPT="))
                 {
-                    PathScriptApresRecuperation = ln.Split('=')[1];
+                    PathScriptApresRecuperation = ln.Split(new char[] { '=' }, 2)[1];
                 }
                 else if (ln.ToUpper().Contains("DATE_DERNIERE_RECUPERATION="))
                 {
@@ -319,8 +319,14 @@ namespace LanteNoDll
                     wf.WriteLine("DATE_DERNIERE_RECUPERATION=" + GlobalSettings.DateDerniereRecuperation);
                 if (!String.IsNullOrEmpty(GlobalSettings.PathScriptApresRecuperation))
                     wf.WriteLine("PATH_SCRIPT=" + GlobalSettings.PathScriptApresRecuperation);
+                if (!String.IsNullOrEmpty(GlobalSettings.UrlProxy))
+                    wf.WriteLine("PROXY_URL=" + GlobalSettings.UrlProxy);
+                if (!String.IsNullOrEmpty(GlobalSettings.PortProxy))
+                    wf.WriteLine("PROXY_PORT=" + GlobalSettings.PortProxy);
                 if (GlobalSettings.showServiceInstaller)
                     wf.WriteLine("SHOW_SERVICE_INSTALLER=TRUE");
+                else
+                    wf.WriteLine("SHOW_SERVICE_INSTALLER=FALSE");
                 if (GlobalSettings.LancerScriptPostTeletran)
                     wf.WriteLine("SCRIPT_POST_TELETRAN=TRUE");
                 if (GlobalSettings.disableDesktopNotification)
@@ -407,7 +413,7 @@ namespace LanteNoDll
                         FileName = Path.Combine(BaseDir, "ScriptPostTeletran.exe"),
                         Arguments = "\"" + string.Join("|", filesSet) + "\""
                     };
-                    Process.Start(info);
+                    Process.Start(info)?.Dispose();
                 }
                 return true;
             }

@@ -44,6 +44,8 @@ namespace LanteNo.Tests
             GlobalSettings.DateCreationAppairage = "16/12/2026 10:00:00";
             GlobalSettings.LancerScriptPostTeletran = true;
             GlobalSettings.skipExtensions = new List<string> { ".tmp" };
+            GlobalSettings.UrlProxy = "proxy.example";
+            GlobalSettings.PortProxy = "3128";
             GlobalSettings.UpdateConfigFile();
 
             GlobalSettings.actionAfterUpload = "BAK";
@@ -51,6 +53,7 @@ namespace LanteNo.Tests
             GlobalSettings.UrlServerSeo = null;
             GlobalSettings.LancerScriptPostTeletran = false;
             GlobalSettings.skipExtensions = new List<string>();
+            GlobalSettings.UrlProxy = GlobalSettings.PortProxy = null;
             GlobalSettings.ReadConfigFile();
 
             var kept = Assert.Single(GlobalSettings.folders);
@@ -68,6 +71,8 @@ namespace LanteNo.Tests
             Assert.Equal("http://127.0.0.1:8080/GetFichiers", GlobalSettings.UrlServerSeo);
             Assert.True(GlobalSettings.LancerScriptPostTeletran);
             Assert.Equal(new[] { ".tmp" }, GlobalSettings.skipExtensions);
+            Assert.Equal("proxy.example", GlobalSettings.UrlProxy);
+            Assert.Equal("3128", GlobalSettings.PortProxy);
 
             // A file that no longer holds the pairing (unpairing_secom) forgets the one read before.
             File.WriteAllLines(GlobalSettings.CONFIG_FILE, new[] { "[OTHERS]", "ACTION_AFTER_UPLOAD=BAK" });
