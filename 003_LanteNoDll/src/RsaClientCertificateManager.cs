@@ -36,7 +36,7 @@ namespace LanteNoDll
             rsa.ExportParameters(true);
 
             // Hash and sign the data
-            byte[] dataToSignArray = Encoding.ASCII.GetBytes(dataToSign);
+            byte[] dataToSignArray = Encoding.UTF8.GetBytes(dataToSign);
             var key = rsa.ExportParameters(true);
             return SignData(dataToSignArray, key);
         }
@@ -87,7 +87,7 @@ namespace LanteNoDll
             csp.Flags = CspProviderFlags.UseMachineKeyStore;
             csp.ProviderName = "Microsoft Strong Cryptographic Provider";
 
-            CryptoKeyAccessRule rule = new CryptoKeyAccessRule(new SecurityIdentifier(WellKnownSidType.WorldSid, null), CryptoKeyRights.FullControl, AccessControlType.Allow);
+            CryptoKeyAccessRule rule = new CryptoKeyAccessRule(new SecurityIdentifier(WellKnownSidType.WorldSid, null), CryptoKeyRights.GenericRead, AccessControlType.Allow);
             csp.CryptoKeySecurity = new CryptoKeySecurity();
             csp.CryptoKeySecurity.SetAccessRule(rule);
 

@@ -55,6 +55,7 @@ namespace LanteNoDll
                         break;
                     }
                 }
+                store.Close();
                 if (certSeo == null)
                 {
                     throw new Exception("Certificate LANTENOSEO not found");
@@ -96,6 +97,7 @@ namespace LanteNoDll
                     break;
                 }
             }
+            store.Close();
             if (certSeo == null)
             {
                 throw new Exception("Certificate LANTENOSEO not found");
