@@ -230,7 +230,8 @@ namespace LanteNoInstaller
                 Log("done!");
             }
 
-            DeleteBakFiles();
+            if (returnResult == "OK")
+                DeleteBakFiles();
 
             return returnResult;
         }
