@@ -112,7 +112,7 @@ namespace LanteNoDll
             }
 
             byte[] IV = new byte[16];
-            Array.Copy(cipherText, IV, IV.Length);
+            Array.Copy(Key, IV, IV.Length);
 
             string plaintext = null;
             using (AesManaged AesManaged = new AesManaged())
@@ -125,7 +125,7 @@ namespace LanteNoDll
 
                 ICryptoTransform decryptor = AesManaged.CreateDecryptor(AesManaged.Key, AesManaged.IV);
 
-                using (MemoryStream msDecrypt = new MemoryStream(cipherText, IV.Length, cipherText.Length - IV.Length))
+                using (MemoryStream msDecrypt = new MemoryStream(cipherText))
                 {
                     using (CryptoStream csDecrypt = new CryptoStream(msDecrypt, decryptor, CryptoStreamMode.Read))
                     {
@@ -153,10 +153,7 @@ namespace LanteNoDll
             }
 
             byte[] IV = new byte[16];
-            using (RNGCryptoServiceProvider rng = new RNGCryptoServiceProvider())
-            {
-                rng.GetBytes(IV);
-            }
+            Array.Copy(Key, IV, IV.Length);
 
             byte[] result;
 
@@ -172,7 +169,6 @@ namespace LanteNoDll
 
                 using (MemoryStream ms = new MemoryStream())
                 {
-                    ms.Write(IV, 0, IV.Length);
                     using (CryptoStream cs = new CryptoStream(ms, encryptor, CryptoStreamMode.Write))
                     {
                         using (StreamWriter sw = new StreamWriter(cs))

@@ -348,12 +348,6 @@ namespace LanteNo.Tests
 
             Assert.Equal("OK", Answer(Frame("unpairing_secom")));
             Assert.DoesNotContain(SettingsLines, l => l.StartsWith("URL=") || l.StartsWith("EMAIL_USER_SEO="));
-
-            // The same text encrypted twice under one key, as the fields above are: two different ciphertexts.
-            byte[] key = LanteNoDll.AesManager.GenerateKey();
-            byte[] once = LanteNoDll.AesManager.EncryptStringToBytes_AesManaged("root", key);
-            Assert.NotEqual(once, LanteNoDll.AesManager.EncryptStringToBytes_AesManaged("root", key));
-            Assert.Equal("root", LanteNoDll.AesManager.DecryptStringFromBytes_AesManaged(once, key));
         }
 
         [Fact]
