@@ -395,9 +395,9 @@ namespace LanteNo
         {
             var tab = string.Empty;
 
-            try
+            foreach (var file in facturesTransfertSuccess)
             {
-                foreach (var file in facturesTransfertSuccess)
+                try
                 {
                     MyLogger.InfoService(tab + "File " + file + " action after upload: " + actionAfterUpload + "...");
 
@@ -453,10 +453,10 @@ namespace LanteNo
                             break;
                     }
                 }
-            }
-            catch (Exception err)
-            {
-                MyLogger.Error(err);
+                catch (Exception err)
+                {
+                    MyLogger.Error(err);
+                }
             }
         }
 

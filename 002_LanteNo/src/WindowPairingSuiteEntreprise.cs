@@ -51,71 +51,81 @@ namespace LanteNo
         /// </summary>
         private async void CallGenerateRsaKey()
         {
-            bool keysExists = await VerifyRsaKeysAsync();
-            if (keysExists)
+            try
             {
-                this.labelAppairage.Text = "Certificats déjà créés...";
-            }
-            else
-            {
-                this.labelAppairage.Text = "Certificats en cours de création...";
-                await GenerateRsaKeyAsync();
-                this.labelAppairage.Text = "Certificats créé avec succès...";
-            }
+                bool keysExists = await VerifyRsaKeysAsync();
+                if (keysExists)
+                {
+                    this.labelAppairage.Text = "Certificats déjà créés...";
+                }
+                else
+                {
+                    this.labelAppairage.Text = "Certificats en cours de création...";
+                    await GenerateRsaKeyAsync();
+                    this.labelAppairage.Text = "Certificats créé avec succès...";
+                }
 
-            await System.Threading.Tasks.Task.Delay(1000);
-            this.labelAppairage.Text = "Chiffrement des données...";
+                await System.Threading.Tasks.Task.Delay(1000);
+                this.labelAppairage.Text = "Chiffrement des données...";
 
-            LanteNoLogger.MyLogger.Info("Generation AES key..");
-            // A fresh AES key for each pairing; it leaves this method only in RSA-encrypted form,
-            // under "key".
-            byte[] key = AesManager.GenerateKey();
+                LanteNoLogger.MyLogger.Info("Generation AES key..");
+                // A fresh AES key for each pairing; it leaves this method only in RSA-encrypted form,
+                // under "key".
+                byte[] key = AesManager.GenerateKey();
 
-            LanteNoLogger.MyLogger.Info("Encrypting AES key..");
-            string encryptedKey = RsaSuiteEntrepriseCertificateManager.Encrypt(key);
+                LanteNoLogger.MyLogger.Info("Encrypting AES key..");
+                string encryptedKey = RsaSuiteEntrepriseCertificateManager.Encrypt(key);
 
-            string osVersion = Environment.OSVersion.ToString();
-            string userName = Environment.UserName;
-            string machineName = Environment.MachineName;
-            string publicKey = RsaClientCertificateManager.ExportPublicKeyBase64();
+                string osVersion = Environment.OSVersion.ToString();
+                string userName = Environment.UserName;
+                string machineName = Environment.MachineName;
+                string publicKey = RsaClientCertificateManager.ExportPublicKeyBase64();
 
-            LanteNoLogger.MyLogger.Info("Encrypting data with AES..");
+                LanteNoLogger.MyLogger.Info("Encrypting data with AES..");
 
 
-            byte[] encryptedVersion = AesManager.EncryptStringToBytes_AesManaged(osVersion, key);
-            byte[] encryptedUserName = AesManager.EncryptStringToBytes_AesManaged(userName, key);
-            byte[] encryptedMachineName = AesManager.EncryptStringToBytes_AesManaged(machineName, key);
-            byte[] encryptedPublicKey = AesManager.EncryptStringToBytes_AesManaged(publicKey, key);
-            // The signature covers only the plain OS version string, not the other fields.
-            byte[] signature = RsaClientCertificateManager.GetSignature(osVersion);
+                byte[] encryptedVersion = AesManager.EncryptStringToBytes_AesManaged(osVersion, key);
+                byte[] encryptedUserName = AesManager.EncryptStringToBytes_AesManaged(userName, key);
+                byte[] encryptedMachineName = AesManager.EncryptStringToBytes_AesManaged(machineName, key);
+                byte[] encryptedPublicKey = AesManager.EncryptStringToBytes_AesManaged(publicKey, key);
+                // The signature covers only the plain OS version string, not the other fields.
+                byte[] signature = RsaClientCertificateManager.GetSignature(osVersion);
             
 
-            LanteNoLogger.MyLogger.Info("Sending encrypted data..");
+                LanteNoLogger.MyLogger.Info("Sending encrypted data..");
 
-            // Every '+' in the Base64 text becomes a space, so a reader must turn spaces back into
-            // '+' before decoding.
-            this.jsonInfo["key"] = encryptedKey.Replace("+", " ");
-            this.jsonInfo["osversion"] = Convert.ToBase64String(encryptedVersion).Replace("+", " ");
-            this.jsonInfo["username"] = Convert.ToBase64String(encryptedUserName).Replace("+", " ");
-            this.jsonInfo["machinename"] = Convert.ToBase64String(encryptedMachineName).Replace("+", " ");
-            this.jsonInfo["publickey"] = Convert.ToBase64String(encryptedPublicKey).Replace("+", " ");
-            this.jsonInfo["signature"] = Convert.ToBase64String(signature).Replace("+", " ");
+                // Every '+' in the Base64 text becomes a space, so a reader must turn spaces back into
+                // '+' before decoding.
+                this.jsonInfo["key"] = encryptedKey.Replace("+", " ");
+                this.jsonInfo["osversion"] = Convert.ToBase64String(encryptedVersion).Replace("+", " ");
+                this.jsonInfo["username"] = Convert.ToBase64String(encryptedUserName).Replace("+", " ");
+                this.jsonInfo["machinename"] = Convert.ToBase64String(encryptedMachineName).Replace("+", " ");
+                this.jsonInfo["publickey"] = Convert.ToBase64String(encryptedPublicKey).Replace("+", " ");
+                this.jsonInfo["signature"] = Convert.ToBase64String(signature).Replace("+", " ");
 
 
-            this.labelAppairage.Text = "Données prêtes à être envoyées.";
-            this.progressBarAppairage.Style = ProgressBarStyle.Blocks;
-            this.progressBarAppairage.Value = 100;
+                this.labelAppairage.Text = "Données prêtes à être envoyées.";
+                this.progressBarAppairage.Style = ProgressBarStyle.Blocks;
+                this.progressBarAppairage.Value = 100;
             
 
-            // jsonInfo is complete only from here; code reading it earlier may find some or all
-            // fields missing.
-            this.button1.Visible = true;
-            this.timer = new Timer();
-            this.timer.Tick += new EventHandler(timerProcessor);
-            // Ticks once a second starting from nbSeconds = 5, so the button shows 4, 3, 2, 1 and
-            // the form closes on the fifth tick.
-            this.timer.Interval = 1000;
-            this.timer.Start();
+                // jsonInfo is complete only from here; code reading it earlier may find some or all
+                // fields missing.
+                this.button1.Visible = true;
+                this.timer = new Timer();
+                this.timer.Tick += new EventHandler(timerProcessor);
+                // Ticks once a second starting from nbSeconds = 5, so the button shows 4, 3, 2, 1 and
+                // the form closes on the fifth tick.
+                this.timer.Interval = 1000;
+                this.timer.Start();
+            }
+            catch (Exception ex)
+            {
+                LanteNoLogger.MyLogger.Error(ex);
+                this.labelAppairage.Text = "Appairage impossible (voir le journal).";
+                this.button1.Text = "Fermer";
+                this.button1.Visible = true;
+            }
         }
 
         private System.Threading.Tasks.Task<bool> VerifyRsaKeysAsync()
@@ -159,6 +169,7 @@ namespace LanteNo
 
         private void button1_Click(object sender, EventArgs e)
         {
+            this.timer?.Dispose();
             this.Close();
         }
 

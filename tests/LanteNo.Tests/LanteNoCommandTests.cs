@@ -266,6 +266,20 @@ namespace LanteNo.Tests
             Assert.Equal(expected == null ? new string[0] : new[] { Path.Combine(dir, expected) }, left);
         }
 
+        // An invoice that is no longer there leaves the others to their after-upload action.
+        [Fact]
+        public void InvoiceTransferActsOnTheOtherInvoicesWhenOneIsGone()
+        {
+            string ff = Folder("ff", "inv.pdf");
+            Settings("[OTHERS]", "ACTION_AFTER_FACFOURN_UPLOAD=DIRDONE");
+            Directory.CreateDirectory(Pub);
+            File.WriteAllText(Path.Combine(Pub, "PathFiles.txt"), new JObject { ["gone.pdf"] = new JArray(Path.Combine(ff, "gone.pdf")), ["inv.pdf"] = new JArray(Path.Combine(ff, "inv.pdf")) }.ToString());
+            string files = string.Join(";", new[] { "gone.pdf", "inv.pdf" }.Select(n => Convert.ToBase64String(Encoding.UTF8.GetBytes(n))));
+
+            Assert.Equal("OK", Answer(Frame("transfer_facture_fourn_completed", ",\"files\":\"" + files + "\"")));
+            Assert.True(File.Exists(Path.Combine(ff, "Factures TRAITEES", "inv.pdf")));
+        }
+
         [Fact]
         public void RestoreBakRemovesTheBakExtension()
         {
@@ -348,6 +362,25 @@ namespace LanteNo.Tests
 
             Assert.Equal("OK", Answer(Frame("unpairing_secom")));
             Assert.DoesNotContain(SettingsLines, l => l.StartsWith("URL=") || l.StartsWith("EMAIL_USER_SEO="));
+        }
+
+        // Without the portal's certificate beside LanteNo.exe nothing can be encrypted: the window shows its button,
+        // which closes it, and the answer holds no field.
+        [Fact]
+        public void PairingWithoutThePortalCertificateCanBeClosed()
+        {
+            string cer = Path.Combine(ExeDir, "Security", "PublicKeyLanteNoSeo.cer");
+            File.Move(cer, cer + ".away");
+            try
+            {
+                JObject answer = Run(Frame("pairing_secom", ",\"url_seo\":\"http://127.0.0.1:1/GetFichiers\",\"user_seo\":\"jean@example.com\""),
+                    () => X.Click(X.Find("Fermer"), 20, 10)).Single();
+                Assert.False(answer.HasValues);
+            }
+            finally
+            {
+                File.Move(cer + ".away", cer);
+            }
         }
 
         [Fact]
