@@ -141,14 +141,20 @@ namespace LanteNo
 
         private void EnregisterParametrage(object sender, EventArgs e)
         {
-            SaveSettings();
+            if (!SaveSettings())
+                return;
 
             String msg = String.Empty;
             GlobalSettings.SaveFichierIni(ref msg, rbFichierConf_Public.Checked);
+            if (!string.IsNullOrEmpty(msg))
+            {
+                MessageBox.Show("Une erreur s'est produite : " + msg, "Erreur", MessageBoxButtons.OK, MessageBoxIcon.Error);
+                return;
+            }
             this.Close();
         }
 
-        private void SaveSettings()
+        private bool SaveSettings()
         {
             #region Scripts 
             if (checkBoxScrpitToExecute.Checked)
@@ -158,7 +164,7 @@ namespace LanteNo
                     if (!File.Exists(textBoxScriptPath.Text))
                     {
                         MessageBox.Show("Le fichier de script spécifié n'est pas valide. Veuillez saisir un chemin valide.", "LanteNo", MessageBoxButtons.OK, MessageBoxIcon.Information);
-                        return;
+                        return false;
                     }
                     else
                         GlobalSettings.PathScriptApresRecuperation = textBoxScriptPath.Text;
@@ -207,7 +213,7 @@ namespace LanteNo
                 else
                 {
                     MessageBox.Show("Le chemin spécifié n'est pas valide. Veuillez saisir un répertoire valide.", "LanteNo", MessageBoxButtons.OK, MessageBoxIcon.Information);
-                    return;
+                    return false;
                 }
             }
 
@@ -260,7 +266,7 @@ namespace LanteNo
                 else
                 {
                     MessageBox.Show("Le chemin spécifié pour la gestion des factures après synchronisation n'est pas valide. Veuillez saisir un répertoire valide.", "LanteNo", MessageBoxButtons.OK, MessageBoxIcon.Information);
-                    return;
+                    return false;
                 }
             }
             #endregion
@@ -288,12 +294,13 @@ namespace LanteNo
                 else
                 {
                     MessageBox.Show("Le chemin spécifié pour la gestion des factures après synchronisation n'est pas valide. Veuillez saisir un répertoire valide.", "LanteNo", MessageBoxButtons.OK, MessageBoxIcon.Information);
-                    return;
+                    return false;
                 }
             }
             #endregion
 
             GlobalSettings.UpdateConfigFile();
+            return true;
         }
 
         private void radioButtonDeplacer_CheckedChanged(object sender, EventArgs e)

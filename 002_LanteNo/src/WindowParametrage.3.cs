@@ -46,7 +46,7 @@ namespace LanteNo
             int heure = 8;
             int minute = 30;
             int second = 0;
-            int interval = 5;
+            int interval = parametres.Interval;
 
             string[] tabTimes = parametres.Heure.Split(':');
             // The time is split on ':' and must have exactly three parts. A value such as "8:30"
@@ -67,8 +67,7 @@ namespace LanteNo
             {
                 interval = 5;
             }
-            parametres = new ParametersTaskInstaller(parametres.Type, parametres.Jours,
-                parametres.Heure, interval);
+            parametres.Interval = interval;
 
             return true;
         }
@@ -184,8 +183,8 @@ namespace LanteNo
                     LanteNoLogger.MyLogger.Info("Registration en cours...");
                     // With a Windows account, the password is stored with the task
                     // (TaskLogonType.Password) so the task can run when that user is not logged
-                    // on. Otherwise the task is registered with the default principal, which the
-                    // log line calls LOCAL SYSTEM.
+                    // on. Otherwise the task is registered as LOCAL SYSTEM (the SYSTEM service
+                    // account), which runs it whether or not anyone is logged on.
                     if (credentials.TypeInstall == TypeUserTask.USER_WINDOW)
                     {
                         LanteNoLogger.MyLogger.Info("Registration tâche avec les droits de l'utilisateur Windows : " + credentials.Username + " (domaine " + credentials.Domain + ")");
@@ -195,7 +194,7 @@ namespace LanteNo
                     else
                     {
                         LanteNoLogger.MyLogger.Info("Registration tâche avec les droits LOCAL SYSTEM");
-                        tasksService.RootFolder.RegisterTaskDefinition(taskName, tsd);
+                        tasksService.RootFolder.RegisterTaskDefinition(taskName, tsd, TaskCreation.CreateOrUpdate, "SYSTEM", null, TaskLogonType.ServiceAccount);
                     }
 
                     LanteNoLogger.MyLogger.Info("Installation terminé !");

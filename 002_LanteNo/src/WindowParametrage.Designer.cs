@@ -19,6 +19,7 @@ namespace LanteNo
 
                 folders.Add(new LanteNoDll.Models.InfoFolder((string)x[0], (string)x[1], (int)x[2], "*.*"));
             }
+            base.OnClosed(e);
 
         }
 

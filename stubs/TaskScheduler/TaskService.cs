@@ -46,6 +46,8 @@ namespace Microsoft.Win32.TaskScheduler
 
         internal string Dir { get; }
 
+        // As the package does for a definition whose principal is left as it is: the current user, with an
+        // interactive token (the task runs only while that user is logged on).
         public Task RegisterTaskDefinition(string path, TaskDefinition definition)
         {
             return RegisterTaskDefinition(path, definition, TaskCreation.CreateOrUpdate, null, null, null);
@@ -62,7 +64,7 @@ namespace Microsoft.Win32.TaskScheduler
             string name = path.Split('\\', '/').Last(p => p.Length > 0);
             if (name.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0)
                 throw new ArgumentException("Invalid task name: " + name);
-            Task task = new Task(name, definition, userId ?? "SYSTEM", logonType?.ToString() ?? "ServiceAccount");
+            Task task = new Task(name, definition, userId ?? Environment.UserName, logonType?.ToString() ?? "InteractiveToken");
             task.Save(Path.Combine(Dir, name + ".xml"));
             return task;
         }
@@ -75,6 +77,8 @@ namespace Microsoft.Win32.TaskScheduler
 
     public enum TaskLogonType
     {
-        Password = 1
+        Password = 1,
+        InteractiveToken = 3,
+        ServiceAccount = 5
     }
 }

@@ -1,8 +1,10 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
+using System.Xml.Linq;
 using LanteNoDll;
 using LanteNoDll.Models;
 using Microsoft.Win32.TaskScheduler;
@@ -27,6 +29,15 @@ namespace LanteNo.Tests
             Directory.CreateDirectory(dir);
             Environment.SetEnvironmentVariable("TASKSCHEDULER_STANDIN_DIR", Path.Combine(dir, "tasks"));
             return dir;
+        }
+
+        // Answers each modal window that opens meanwhile (message boxes, the account window).
+        private static Timer AnswerDialogs(Action<Form> answer)
+        {
+            Timer timer = new Timer { Interval = 300 };
+            timer.Tick += (s, e) => Application.OpenForms.Cast<Form>().Where(f => !(f is WindowParametrage)).ToList().ForEach(answer);
+            timer.Start();
+            return timer;
         }
 
         [Fact]
@@ -60,6 +71,13 @@ namespace LanteNo.Tests
                 // The delete icon (column 5) of the second row.
                 typeof(WindowParametrage).GetMethod("dataGridViewFolder_CellClick", BindingFlags.NonPublic | BindingFlags.Instance)
                     .Invoke(w, new object[] { Field<DataGridView>(w, "dataGridViewFolder"), new DataGridViewCellEventArgs(5, 1) });
+                // A move folder that does not exist: the message, and the window stays open.
+                Field<RadioButton>(w, "radioButtonDeplacer").Checked = true;
+                Field<TextBox>(w, "textboxDossierDeplacement").Text = Path.Combine(dir, "missing");
+                using (AnswerDialogs(f => f.Close()))
+                    Field<Button>(w, "button2").PerformClick();
+                Assert.False(w.IsDisposed);
+
                 Field<RadioButton>(w, "radioButtonSuppression").Checked = true;
 
                 Field<TabControl>(w, "tabControl1").SelectedIndex = 1;
@@ -120,6 +138,24 @@ namespace LanteNo.Tests
                 // No return task was registered: its label keeps the designer text.
                 Assert.Equal("Tâche enregistrée le : -", Field<Label>(w, "labelCreationTaskRetour").Text);
             }
+        }
+
+        // The account window answered with "LOCAL SYSTEM".
+        [Fact]
+        public void TaskRegisteredForTheLocalSystemAccountRunsAsSystem()
+        {
+            string dir = NewFolder();
+            using (AnswerDialogs(f =>
+            {
+                if (f.Controls["radioLocalSystem"] is RadioButton localSystem)
+                    localSystem.Checked = true;
+                f.DialogResult = DialogResult.OK;
+            }))
+                Assert.True((bool)typeof(WindowParametrage).GetMethod("InstallationTachePlanifiee", BindingFlags.NonPublic | BindingFlags.Static)
+                    .Invoke(null, new object[] { new ParametersTaskInstaller("RETOUR", "1111111", "08:30:00", 0) }));
+            XElement task = XElement.Load(Path.Combine(dir, "tasks", "LanteNoTaskSensRetour.xml"));
+            Assert.Equal("SYSTEM", (string)task.Attribute("account"));
+            Assert.Equal("ServiceAccount", (string)task.Attribute("logonType"));
         }
     }
 }
