@@ -754,6 +754,8 @@ namespace LanteNo
                         List<String> cheminsFichiersTmp = DicoNomFichierCheminsFichiers[nomFichier];
                         cheminsFichiers.AddRange(cheminsFichiersTmp);
                     }
+                    else
+                        cheminsFichiers.Add(nomFichier);
                 }
                 
                 if (!atLeastOneFileInDico)

@@ -116,6 +116,7 @@ namespace LanteNo
                 return false;
 
             string[] subKeyNames = rk.GetSubKeyNames();
+            rk.Close();
 
             foreach (string subKeyName in subKeyNames)
             {
@@ -192,7 +193,7 @@ namespace LanteNo
 
                 try
                 {
-                    string url = @"http://updates.example/lanteno/LanteNoInstaller.exe";
+                    string url = @"https://updates.example/lanteno/LanteNoInstaller.exe";
 
                     WebClient wc = new WebClient();
                     if (LanteNoDll.GlobalSettings.UrlProxy != null && LanteNoDll.GlobalSettings.UrlProxy != "")
@@ -209,7 +210,7 @@ namespace LanteNo
                 }
                 catch (Exception ex)
                 {
-                    LanteNoLogger.MyLogger.Error("Update impossible : http://updates.example/lanteno/LanteNoInstaller.exe non joignable." + System.Environment.NewLine + ex.Message + System.Environment.NewLine + ex.StackTrace);
+                    LanteNoLogger.MyLogger.Error("Update impossible : https://updates.example/lanteno/LanteNoInstaller.exe non joignable." + System.Environment.NewLine + ex.Message + System.Environment.NewLine + ex.StackTrace);
                     throw;
                 }
             }

@@ -109,7 +109,7 @@ namespace LanteNo
         {
             string error = "2511";
             string tmpZip = Path.GetTempFileName();
-            string tmpDirectory = Path.Combine(Path.GetTempPath(), Path.GetFileNameWithoutExtension(Path.GetTempFileName()));
+            string tmpDirectory = Path.Combine(Path.GetTempPath(), Path.GetFileNameWithoutExtension(Path.GetRandomFileName()));
             try
             {
                 labelInfo.Text = @"Téléchargement du zip en cours...";
