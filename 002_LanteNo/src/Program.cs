@@ -455,7 +455,7 @@ namespace LanteNo
                         GetDicoNomFichierCheminsFichiers();
 
                         string strFacturesSucceeded = data is not null && data["files"] is not null ? data["files"].Value<string>() ?? "" : "";
-                        List<string> facturesSucceeded = strFacturesSucceeded.Split(separator: ';').ToList();
+                        List<string> facturesSucceeded = strFacturesSucceeded.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries).ToList();
                         List<string> factures = new List<string>();
                         foreach (string filenameEncoded64 in facturesSucceeded)
                         {
@@ -486,7 +486,7 @@ namespace LanteNo
 
                         string strFacturesFailed = data is not null && data["files"] is not null ? data["files"].Value<string>() ?? "" : "";
                         MyLogger.Info($"strFacturesFailed = {strFacturesFailed}");
-                        List<string> facturesFailed = strFacturesFailed.Split(separator: ';').ToList();
+                        List<string> facturesFailed = strFacturesFailed.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries).ToList();
                         List<string> factures = new List<string>();
                         foreach (string filenameEncoded64 in facturesFailed)
                         {

@@ -465,9 +465,9 @@ namespace LanteNo
         {
             var tab = string.Empty;
 
-            try
+            foreach (var file in facturesTransfertFailed)
             {
-                foreach (var file in facturesTransfertFailed)
+                try
                 {
                     var newFilePath = file;
                     MyLogger.InfoService(tab + "File " + file + " action after upload: " + actionAfterUpload + "...");
@@ -495,10 +495,10 @@ namespace LanteNo
                     File.Delete(file);
                     MyLogger.InfoService(tab + $"File {file} deleted after upload");
                 }
-            }
-            catch (Exception err)
-            {
-                MyLogger.Error(err);
+                catch (Exception err)
+                {
+                    MyLogger.Error(err);
+                }
             }
         }
 
