@@ -70,7 +70,7 @@ namespace LanteNo
                     }
                 }
 
-                buttonClose.Text = "Ok (" + nbSeconds-- + ")";
+                buttonClose.Text = "Ok (" + nbSeconds + ")";
 
                 timer = new Timer();
                 timer.Tick += new EventHandler(timerProcessor);
@@ -169,6 +169,7 @@ namespace LanteNo
                     labelInfo.Text = @"Traitement fichier :" + fichier;
                     string typeFichier = Path.GetExtension(fichier).Replace(".", "").ToUpper();
                     typeFichier = typeFichier.Replace("EXT", "REL");
+                    bool recupere = false;
                     foreach (LanteNoDll.Models.InfoFolderRetour infoFolder in GlobalSettings.foldersRetour)
                     {
                         // On recopie si le type du fichier (REL ou AGRE) correspond a celui configuré dans les fichierRetour ou si le parametrage dans folderRetour est TOUS 
@@ -179,7 +180,9 @@ namespace LanteNo
                             File.Copy(fichier, urlDestination, true);
                             LanteNoLogger.MyLogger.Info("ok", false);
                             fichiersTraites.Add(urlDestination);
-                            nbDownloadedFiles++;
+                            if (!recupere)
+                                nbDownloadedFiles++;
+                            recupere = true;
                         }
                         else
                         {
