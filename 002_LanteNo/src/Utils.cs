@@ -85,7 +85,7 @@ namespace LanteNo
             return false;
         }
 
-        public static string GetSizeFile(int size, bool isFrench = false)
+        public static string GetSizeFile(long size, bool isFrench = false)
         {
             if (size < 1000)
                 return isFrench ? " 1 Ko" : " 1 Kb";

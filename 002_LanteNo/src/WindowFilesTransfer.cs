@@ -120,9 +120,7 @@ namespace LanteNo
                     if (folder.Pattern.Equals("*.*") || GlobalSettings.CheckPatternFilename(folder.Pattern, Path.GetFileName(f)))
                     {
                         FileInfo file = new FileInfo(f);
-                        // The length is cast to int before formatting, so the displayed size is
-                        // only correct for files under 2 GB.
-                        tableFilesToSync.Rows.Add(new object[] { Path.GetFileName(f), f, Utils.GetSizeFile(((int)file.Length), true) });
+                        tableFilesToSync.Rows.Add(new object[] { Path.GetFileName(f), f, Utils.GetSizeFile(file.Length, true) });
                     }
                 }
             }
