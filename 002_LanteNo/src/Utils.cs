@@ -148,7 +148,9 @@ namespace LanteNo
             if (rk == null)
                 return false;
 
-            Object value = rk.GetValue(valueName);
+            Object value;
+            using (rk)
+                value = rk.GetValue(valueName);
             if (value == null || string.IsNullOrEmpty(value.ToString()))
                 return false;
 
@@ -182,7 +184,7 @@ namespace LanteNo
         /// </summary>
         public static void StartUpdate()
         {
-            string pathInstaller = System.IO.Path.GetTempFileName() + ".exe";
+            string pathInstaller = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName() + ".exe");
 
             if (System.Diagnostics.FileVersionInfo.GetVersionInfo("LanteNoInstaller.exe").FileVersion.Equals("1.5.0.0"))
             {
