@@ -443,13 +443,15 @@ namespace LanteNo
 
         private void buttonSelectScript_Click(object sender, EventArgs e)
         {
-            OpenFileDialog dialog = new OpenFileDialog();
-            dialog.DefaultExt = ".bat";
-            dialog.Filter = "BATCH Files (*.bat)|*.bat|SHELL Files (*.sh)|*.sh|Power Shell Files (*.ps1)|*.ps1|VB Files (*.vbs)|*.vbs";
+            using (OpenFileDialog dialog = new OpenFileDialog())
+            {
+                dialog.DefaultExt = ".bat";
+                dialog.Filter = "BATCH Files (*.bat)|*.bat|SHELL Files (*.sh)|*.sh|Power Shell Files (*.ps1)|*.ps1|VB Files (*.vbs)|*.vbs";
 
-            if (dialog.ShowDialog() == DialogResult.OK) {
-                string fileName = dialog.FileName;
-                this.textBoxScriptPath.Text = fileName;
+                if (dialog.ShowDialog() == DialogResult.OK) {
+                    string fileName = dialog.FileName;
+                    this.textBoxScriptPath.Text = fileName;
+                }
             }
         }
 
@@ -473,11 +475,14 @@ namespace LanteNo
             {
                 if (e.RowIndex < 0) return;
 
-                DataGridViewCell supCell = ((DataGridView)sender).Rows[e.RowIndex].Cells["Suppression"];
-
-                if (supCell is DataGridViewImageCell)
+                for (int i = e.RowIndex; i < e.RowIndex + e.RowCount; i++)
                 {
-                    supCell.Value = (global::LanteNo.Properties.Resources.delete_20);
+                    DataGridViewCell supCell = ((DataGridView)sender).Rows[i].Cells["Suppression"];
+
+                    if (supCell is DataGridViewImageCell)
+                    {
+                        supCell.Value = (global::LanteNo.Properties.Resources.delete_20);
+                    }
                 }
             }
             catch (Exception ex)
@@ -633,6 +638,7 @@ namespace LanteNo
             catch (Exception ex)
             {
                 MyLogger.Error(ex);
+                MessageBox.Show("Une erreur s'est produite : " + ex.Message, "Erreur", MessageBoxButtons.OK, MessageBoxIcon.Error);
             }            
         }
 

@@ -96,6 +96,7 @@ namespace LanteNo
 
             // A null result means the user closed or cancelled the login window.
             var credentials = wl.GetCredentials();
+            wl.Dispose();
             if (credentials == null)
             {
                 LanteNoLogger.MyLogger.Info("Installation tâche planifiée arrétée par l'utilisateur.");

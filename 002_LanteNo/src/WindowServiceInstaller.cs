@@ -43,8 +43,9 @@ namespace LanteNo
             catch(Exception ex)
             {
                 LanteNoLogger.MyLogger.Error(ex);
+                MessageBox.Show("Une erreur s'est produite : " + ex.Message, "Erreur", MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
-            // Reached even when the launch failed; that error is only logged.
+            // Reached even when the launch failed, once that error has been shown.
             this.Close();
         }
 
