@@ -308,6 +308,14 @@ Public Module General
     End Function
 
     ''' <summary>
+    ''' Lines of a file read byte for byte in code page 1252, a BOM included, as StreamToString
+    ''' reads a stream; the final line break gives no empty last line.
+    ''' </summary>
+    Private Function LignesOctetPourOctet(FileName As String) As String()
+        Return Regex.Split(Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(FileName)).TrimEnd(ControlChars.Cr, ControlChars.Lf), "\r?\n|\r")
+    End Function
+
+    ''' <summary>
     ''' Permet de transformer un stream en chaine de caractère
     ''' </summary>
     ''' <param name="s"></param>
@@ -902,7 +910,7 @@ Public Module General
             If nbExtraits <= 1 Then
                 AddLog("Nombre d'extraits = " & nbExtraits & " => Découpage XML non nécessaire")
                 ' Read byte for byte in code page 1252, a BOM included, like the split documents below.
-                Dim lines() As String = Regex.Split(Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(FileName)).TrimEnd(ControlChars.Cr, ControlChars.Lf), "\r?\n|\r")
+                Dim lines() As String = LignesOctetPourOctet(FileName)
                 For Each l In lines
                     AddToDictionary(dicFichiers, Path.Combine(Path.GetDirectoryName(FileName), strNomFichierSansExtension & ExtensionFichierDecoupe), l)
                 Next
@@ -1832,7 +1840,7 @@ Public Module General
             ' The content is re-read as text and later written in code page 1252 with CRLF
             ' endings. The output bytes can therefore differ from the original's; an XML file is
             ' read byte for byte in code page 1252, so only its line endings can.
-            Dim lines() As String = If(isXML(CheminCompletFichier), Regex.Split(Encoding.GetEncoding(1252).GetString(File.ReadAllBytes(CheminCompletFichier)).TrimEnd(ControlChars.Cr, ControlChars.Lf), "\r?\n|\r"), File.ReadAllLines(CheminCompletFichier))
+            Dim lines() As String = If(isXML(CheminCompletFichier), LignesOctetPourOctet(CheminCompletFichier), File.ReadAllLines(CheminCompletFichier))
 
             For i As Integer = 0 To lines.Length - 1
                 Dim line As String = lines(i)

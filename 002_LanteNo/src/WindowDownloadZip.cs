@@ -180,8 +180,6 @@ namespace LanteNo
                             File.Copy(fichier, urlDestination, true);
                             LanteNoLogger.MyLogger.Info("ok", false);
                             fichiersTraites.Add(urlDestination);
-                            if (!recupere)
-                                nbDownloadedFiles++;
                             recupere = true;
                         }
                         else
@@ -189,6 +187,8 @@ namespace LanteNo
                             LanteNoLogger.MyLogger.Info("Ignoré (TypeFichierShort=" + infoFolder.TypeFichierShort + ")", false);
                         }
                     }
+                    if (recupere)
+                        nbDownloadedFiles++;
                     await Task.Delay(250);
                 }
 
