@@ -1,8 +1,8 @@
 // STAND-IN for the remote web portal that LanteNo and LanteNoService talk to (the real portal cannot be had).
 // Not part of the product: an HttpListener on 127.0.0.1:<port> that speaks the client's protocol
-// (006_LanteNoService/src/SuiteEntrepriseManager.cs, 002_LanteNo/src/WindowPairingSuiteEntreprise.cs) with
+// (LanteNoService/SuiteEntrepriseManager.cs, LanteNo/WindowPairingSuiteEntreprise.cs) with
 // LanteNoDll's own members. Its private key is portal.pfx (beside this file); its certificate is the client's
-// 003_LanteNoDll/src/Security/PublicKeyLanteNoSeo.cer. Everything it keeps lies under the data folder it is given:
+// LanteNoDll/Security/PublicKeyLanteNoSeo.cer. Everything it keeps lies under the data folder it is given:
 //   clients/<hash>.xml    public keys of the paired clients
 //   outbox/<TYPE>/<file>  files waiting for GetFichiers; TYPE is the folder's name (REL, SDD_IMP, LCR_IMP...)
 //   delivered/<TYPE>/     files already answered once (so a second GetFichiers gets nothing new)

@@ -39,14 +39,14 @@ namespace LanteNo.Tests
             try { Directory.Delete(dir, true); } catch (IOException) { }
         }
 
-        // LanteNo's own output folder: the test's output path with the test project's folder replaced by 002's.
+        // LanteNo's own output folder: the test's output path with the test project's folder replaced by LanteNo's.
         private static string FindExeDir()
         {
             var bin = new DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory.TrimEnd('/'));
             var root = bin;
             while (!File.Exists(Path.Combine(root.FullName, "LanteNo.sln")))
                 root = root.Parent;
-            return Path.Combine(root.FullName, "002_LanteNo", "src", "bin", bin.Parent.Name, bin.Name);
+            return Path.Combine(root.FullName, "LanteNo", "bin", bin.Parent.Name, bin.Name);
         }
 
         private string Folder(string name, params string[] files)
