@@ -34,63 +34,60 @@ namespace LanteNoLogger
                 }
 
                 //*** 2
-                string temp = string.Format("Method: {0,-20}{2}Error: {1}{2}StackTrace: {3}",
+                Error(string.Format("Method: {0,-20}{2}Error: {1}{2}StackTrace: {3}",
                        ex.TargetSite != null ? ex.TargetSite.ToString() : "unknown",
                        ex.Message,
-                       Environment.NewLine, ex.StackTrace);
-                Error(temp);
+                       Environment.NewLine, ex.StackTrace));
             }
         }
 
-        public static void SetFichierLog(string v)
+        public static void SetFichierLog(string typeTache)
         {
-            // This local hides the static PATH_LOG, so the switch never changes where Error and
-            // Info write.
-            string PATH_LOG = string.Empty;
-            switch (v)
+            string pathLogTache = string.Empty;
+            switch (typeTache)
             {
 
                 case "ALLER":
                     // The date comes from DateTime.Today at the call, so a new daily file starts
                     // only when this method is called again after midnight.
-                    PATH_LOG = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", @"ServiceTask_Aller_" + DateTime.Today.ToString("yyyy-MM-dd") + ".txt");
+                    pathLogTache = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", @"ServiceTask_Aller_" + DateTime.Today.ToString("yyyy-MM-dd") + ".txt");
                     break;
                 case "RETOUR":
-                    PATH_LOG = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", @"ServiceTask_Retour_" + DateTime.Today.ToString("yyyy-MM-dd") + ".txt");
+                    pathLogTache = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", @"ServiceTask_Retour_" + DateTime.Today.ToString("yyyy-MM-dd") + ".txt");
                     break;
                 case "FACFOURN":
-                    PATH_LOG = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", $@"ServiceTask_FactureFournisseur_{DateTime.Today:yyyy-MM-dd}.txt");
+                    pathLogTache = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", $@"ServiceTask_FactureFournisseur_{DateTime.Today:yyyy-MM-dd}.txt");
                     break;
                 case "FACCLIENT":
-                    PATH_LOG = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", $@"ServiceTask_FactureClient_{DateTime.Today:yyyy-MM-dd}.txt");
+                    pathLogTache = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", $@"ServiceTask_FactureClient_{DateTime.Today:yyyy-MM-dd}.txt");
                     break;
 
                 // Any other value, including null, goes to the shared TouteAction file.
                 default:
-                    PATH_LOG = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", @"ServiceTask_TouteAction_" + DateTime.Today.ToString("yyyy-MM-dd") + ".txt");
+                    pathLogTache = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, @"log", @"ServiceTask_TouteAction_" + DateTime.Today.ToString("yyyy-MM-dd") + ".txt");
                     break;
             }
 
-            if (!File.Exists(PATH_LOG))
+            if (!File.Exists(pathLogTache))
             {
-                CreerFichier(PATH_LOG);
+                CreerFichier(pathLogTache);
             }
 
             // The chosen daily file is kept in _LOG_FILE for the service methods; Error and Info
             // keep writing to PATH_LOG.
-            _LOG_FILE = PATH_LOG;
+            _LOG_FILE = pathLogTache;
         }
 
 
         /// <summary>
         /// Creer fichier
         /// </summary>
-        /// <param name="fileConfig"></param>
-        private static void CreerFichier(string fileConfig)
+        /// <param name="filePath"></param>
+        private static void CreerFichier(string filePath)
         {
             int TotalTentative = 5;
             int Tentative = 0;
-            string dirname = Path.GetDirectoryName(fileConfig);
+            string dirname = Path.GetDirectoryName(filePath);
             string action = string.Empty;
 
             // Up to five attempts; the break after the try runs only when both steps succeed, and
@@ -107,10 +104,10 @@ namespace LanteNoLogger
                     }
 
                     action = "création fichier";
-                    if (!File.Exists(fileConfig))
+                    if (!File.Exists(filePath))
                     {
 
-                        using (FileStream fs = File.Create(fileConfig))
+                        using (FileStream fs = File.Create(filePath))
                         {
                         }
 
@@ -319,7 +316,6 @@ namespace LanteNoLogger
                 using (var logFile = File.AppendText(CheckServiceLogFile()))
                 {
                     bool first = true;
-                    string temp = "";
                     for (Exception ex = e; ex != null; ex = ex.InnerException)
                     {
                         //*** 1
@@ -332,11 +328,10 @@ namespace LanteNoLogger
                         }
 
                         //*** 2
-                        temp = string.Format("Method: {0,-20}{2}Error: {1}{2}StackTrace: {3}",
+                        logFile.WriteLine(string.Format("Method: {0,-20}{2}Error: {1}{2}StackTrace: {3}",
                                ex.TargetSite != null ? ex.TargetSite.ToString() : "unknown",
                                ex.Message,
-                               Environment.NewLine, ex.StackTrace);
-                        logFile.WriteLine(temp);
+                               Environment.NewLine, ex.StackTrace));
                     }
                 }
             }
@@ -347,9 +342,9 @@ namespace LanteNoLogger
             }
         }
 
-        public static void DebugService(string v)
+        public static void DebugService(string mex)
         {
-            AddLog("DBG " + v);
+            AddLog("DBG " + mex);
         }
     }
 }
