@@ -24,7 +24,7 @@ namespace LanteNoInstaller
 
         void Log(Exception e)
         {
-            bool first = true; string lastmex = "";
+            bool first = true;
             for(; e != null; e = e.InnerException)
             {
                 if (first)
@@ -33,15 +33,14 @@ namespace LanteNoInstaller
                     first = false;
                 }
 
-                lastmex = string.Format("Method: {0,-20}{2}" +
+                Log(string.Format("Method: {0,-20}{2}" +
                        "Error: {1}{2}" +
                        "StackTrace: {3}",
                        e.TargetSite != null ? e.TargetSite.ToString() : "unknown",
                        e.Message,
                        Environment.NewLine,
                        e.StackTrace
-                   );
-                Log(lastmex);
+                   ));
             }
         }
 
@@ -89,7 +88,7 @@ namespace LanteNoInstaller
         /// </summary>
         public async Task<string> DownloadZipSetup()
         {
-            string localZipSetupPath = Path.GetTempFileName().ToString();
+            string localZipSetupPath = Path.GetTempFileName();
             string erreurCode        = "3611";
             string returnResult      = string.Empty;
             string path              = "C:\\Users\\Public\\LanteNo";
@@ -368,8 +367,7 @@ namespace LanteNoInstaller
 
         bool IsFirstInstall()
         {
-            bool firstInstall = !Directory.Exists("C:\\Users\\Public\\LanteNo");
-            return firstInstall;
+            return !Directory.Exists("C:\\Users\\Public\\LanteNo");
         }
 
         private void Window_KeyDown(object sender, KeyEventArgs e)
