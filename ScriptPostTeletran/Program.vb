@@ -50,7 +50,7 @@ Public Class Program
             End If
 
             Try
-                Dim listeFichiersATraiter As New List(Of String)
+                Dim listeDossiers As New List(Of String)
                 If args IsNot Nothing AndAlso args.Length > 0 Then
 
                     ' "f" (any case) switches to folder scan. The found paths are joined with "|"
@@ -59,10 +59,10 @@ Public Class Program
                         Dim listeFichiersArgATraiter As New List(Of String)
                         General.AddLog("Lancement du script avec analyse des dossiers", General.EnumLevelLog.Info)
                         'Récup des dossiers paramétrés
-                        listeFichiersATraiter = Parametres.ScanFolder_Dossiers
-                        General.AddLog("Dossiers paramétrés = " & String.Join(",", listeFichiersATraiter.ToArray), General.EnumLevelLog.Info)
+                        listeDossiers = Parametres.ScanFolder_Dossiers
+                        General.AddLog("Dossiers paramétrés = " & String.Join(",", listeDossiers.ToArray), General.EnumLevelLog.Info)
                         'Scan de chaque dossier
-                        For Each dossier In listeFichiersATraiter
+                        For Each dossier In listeDossiers
                             ' An empty suffix setting skips no file. An empty folder entry makes
                             ' GetFiles throw, which ends the whole run through the outer Catch.
                             General.AddLog("Analyse du dossier " & dossier, General.EnumLevelLog.Info)
