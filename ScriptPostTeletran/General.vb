@@ -2264,23 +2264,23 @@ Public Module General
     ''' <summary>
     ''' Permet de savoir si le chemin entré par l'utilisateur est valide
     ''' </summary>
-    ''' <param name="path__1"></param>
+    ''' <param name="chemin"></param>
     ''' <returns></returns>
-    Public Function IsCheminValide(path__1 As String) As Boolean
+    Public Function IsCheminValide(chemin As String) As Boolean
 
         ' A UNC path is accepted with no further check. Otherwise the path must start with a drive
         ' letter, a colon and a backslash: "C:\Data" passes, "C:" fails. The rest must avoid
         ' invalid path characters and : / ? * ". A Nothing path throws.
         ' Off Windows, any absolute path of the platform is accepted.
-        If Path.DirectorySeparatorChar <> "\"c Then Return Path.IsPathRooted(path__1)
-        If path__1.StartsWith("\\") Then
+        If Path.DirectorySeparatorChar <> "\"c Then Return Path.IsPathRooted(chemin)
+        If chemin.StartsWith("\\") Then
             ' Le dossier est un chemin UNC
             Return True
         End If
 
         ' On vérifie les 3 premiers caractères.
         '   Cela suppose que l'on utilise le format suivant : LETTRE:\
-        Dim refPath As String = If(path__1.Length > 3, path__1.Substring(0, 3), path__1)
+        Dim refPath As String = If(chemin.Length > 3, chemin.Substring(0, 3), chemin)
 
         ' On vérifie que c'est bien une lettre suivie de deux points et d'une barre oblique inverse
         Dim regNoErrors As New Regex("^[a-zA-Z]:\\$")
@@ -2292,7 +2292,7 @@ Public Module General
         invalid = invalid + ":/?*"""
 
         Dim reg = New Regex("[" & Regex.Escape(invalid) & "]")
-        If reg.IsMatch(path__1.Substring(3, path__1.Length - 3)) Then Return False
+        If reg.IsMatch(chemin.Substring(3, chemin.Length - 3)) Then Return False
         Return True
     End Function
 
