@@ -575,9 +575,9 @@ Public Module General
                 ' Example: part 7 gives "_007". Padding does not truncate, so part 1000 gives
                 ' "_1000".
                 Dim strNumero As String = num_fichier_decoupe.ToString.PadLeft(3, "0"c)
-                Dim cheminFichierSoRiBe As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(FileName), strNomFichierSansExtension & "_" & strNumero & ExtensionFichierDecoupe)
+                Dim cheminFichierDecoupe As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(FileName), strNomFichierSansExtension & "_" & strNumero & ExtensionFichierDecoupe)
 
-                AddToDictionary(dicFichiers, cheminFichierSoRiBe, lines(i))
+                AddToDictionary(dicFichiers, cheminFichierDecoupe, lines(i))
 
                 ' A record whose first two characters are "9 " closes the current part. That line
                 ' stays in the current file, and the next line starts a new number. A line must be
@@ -947,7 +947,7 @@ Public Module General
 
                 ' The IBAN comes before the base name, unlike the CFONB split. Example:
                 ' "RELEVE.EXT" with IBAN "AB12" gives "AB12_RELEVE.EXT".
-                Dim cheminFichierSoRiBe As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(FileName), PartieNomFichier(iban) & "_" & strNomFichierSansExtension & ExtensionFichierDecoupe)
+                Dim cheminFichierDecoupe As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(FileName), PartieNomFichier(iban) & "_" & strNomFichierSansExtension & ExtensionFichierDecoupe)
                 iban = Replace(iban, " ", "")
 
                 Dim IbanDuCompteTraite As String = String.Empty
@@ -979,7 +979,7 @@ Public Module General
                     Dim lines() As String = Regex.Split(fichierRez, "\r?\n|\r")
 
                     For Each l In lines
-                        AddToDictionary(dicFichiers, cheminFichierSoRiBe, l)
+                        AddToDictionary(dicFichiers, cheminFichierDecoupe, l)
                     Next
                 End Using
 
@@ -1156,7 +1156,7 @@ Public Module General
                     ' a single output file.
                     Dim strNomFichier As String = strNomFichierSansExtension.Replace("[&NC]", PartieNomFichier(IbanFichier.Replace(" ", "")))
 
-                    Dim cheminFichierSoRiBe As String = System.IO.Path.Combine(CheminCompletFichierDepart, strNomFichier & strExtFichierDepart)
+                    Dim cheminFichierDecoupe As String = System.IO.Path.Combine(CheminCompletFichierDepart, strNomFichier & strExtFichierDepart)
                     IbanFichier = Replace(IbanFichier, " ", "")
 
                     Dim IbanDuCompteTraite As String = String.Empty
@@ -1183,7 +1183,7 @@ Public Module General
                         Dim lines() As String = Regex.Split(fichierRez, "\r?\n|\r")
 
                         For Each l In lines
-                            AddToDictionary(dicFichiers, cheminFichierSoRiBe, l)
+                            AddToDictionary(dicFichiers, cheminFichierDecoupe, l)
                         Next
                     End Using
                 Next
@@ -1213,7 +1213,7 @@ Public Module General
 
                     Dim strNomFichier As String = strNomFichierSansExtension.Replace("[&NC]", PartieNomFichier(IbanFichier.Replace(" ", "")))
 
-                    Dim cheminFichierSoRiBe As String = System.IO.Path.Combine(CheminCompletFichierDepart, strNomFichier & strExtFichierDepart)
+                    Dim cheminFichierDecoupe As String = System.IO.Path.Combine(CheminCompletFichierDepart, strNomFichier & strExtFichierDepart)
                     IbanFichier = Replace(IbanFichier, " ", "")
 
                     Dim IbanDuCompteTraite As String = String.Empty
@@ -1240,7 +1240,7 @@ Public Module General
                         Dim lines() As String = Regex.Split(fichierRez, "\r?\n|\r")
 
                         For Each l In lines
-                            AddToDictionary(dicFichiers, cheminFichierSoRiBe, l)
+                            AddToDictionary(dicFichiers, cheminFichierDecoupe, l)
                         Next
                     End Using
                 Next
