@@ -23,7 +23,7 @@ Public Class MyLog
     ''' Retargets every RollingFileAppender, subclasses included, and does nothing until Configure
     ''' has succeeded. Any exception is swallowed, so the caller gets no sign of failure.
     ''' </summary>
-    Public Shared Sub ChangeLogFile(v As String)
+    Public Shared Sub ChangeLogFile(cheminFichierLog As String)
         Try
             ' This gets the Log4NET "logger repository" so that we can access the 
             ' defined appenders
@@ -40,7 +40,7 @@ Public Class MyLog
                         Dim fileAppender As log4net.Appender.RollingFileAppender = CType(appender, log4net.Appender.RollingFileAppender)
 
                         ' Actually change the path for the log file
-                        fileAppender.File = v
+                        fileAppender.File = cheminFichierLog
 
                         ' Tells the RollingFileAppender to update based on the changes 
                         ' made above.
