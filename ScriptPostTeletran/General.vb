@@ -2124,10 +2124,10 @@ Public Module General
 
             Dim dtListeCompte As New DataTable() With {.TableName = "dtListeCompte"}
 
-            Dim fini As New FileIni
+            Dim fichierIni As New FileIni
             ' This reads the value SauvegarderListeCompte writes under the same key: base64 of the
             ' list table's XML.
-            Dim strDatatable As String = fini.Read("dtListeCompte", "")
+            Dim strDatatable As String = fichierIni.Read("dtListeCompte", "")
 
             If Not String.IsNullOrEmpty(strDatatable) Then
                 Using sR As MemoryStream = GenerateStreamFromStringB64(strDatatable)
@@ -2315,8 +2315,8 @@ Public Module General
 
         End If
 
-        Dim fInt As New FileIni()
-        fInt.Write("dtListeCompte", buffer)
+        Dim fichierIni As New FileIni()
+        fichierIni.Write("dtListeCompte", buffer)
     End Sub
 
     ''' <summary>
