@@ -1260,8 +1260,8 @@ Public Module General
     Public Function SerializeObjectToXML(input As Object, type As Type) As String
         Dim xmlContent As String = String.Empty
 
-        Dim strXML = New MemoryStream()
-        Dim xtw = New Xml.XmlTextWriter(strXML, Encoding.UTF8)
+        Dim msXml = New MemoryStream()
+        Dim xtw = New Xml.XmlTextWriter(msXml, Encoding.UTF8)
         xtw.Formatting = Formatting.None
 
         Dim ns As New XmlSerializerNamespaces()
@@ -1274,10 +1274,10 @@ Public Module General
             Dim s = New Xml.Serialization.XmlSerializer(type)
             s.Serialize(xtw, input, ns)
             xtw.Flush()
-            strXML.Seek(0, SeekOrigin.Begin)
+            msXml.Seek(0, SeekOrigin.Begin)
 
             Dim sr As StreamReader
-            sr = New StreamReader(strXML, Encoding.UTF8)
+            sr = New StreamReader(msXml, Encoding.UTF8)
 
             xmlContent = sr.ReadToEnd()
 
@@ -1285,7 +1285,7 @@ Public Module General
             Debug.WriteLine(e.Message)
         Finally
             sw.Close()
-            strXML.Close()
+            msXml.Close()
             xtw.Close()
         End Try
 
