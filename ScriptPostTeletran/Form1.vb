@@ -828,9 +828,9 @@ Public Class Form1
 
             ' The grid can be sorted by name, so the table row is taken from the grid row.
             Dim tempDr As DataRow = CType(ListeCompte_dgv.SelectedCells.Item(0).OwningRow.DataBoundItem, DataRowView).Row
-            Dim makeFrom As String = CStr(tempDr(0))
-            Dim listing As String = CStr(tempDr(1))
-            Using func As New FormListeCompte(makeFrom, listing)
+            Dim nomListe As String = CStr(tempDr(0))
+            Dim listeComptes As String = CStr(tempDr(1))
+            Using func As New FormListeCompte(nomListe, listeComptes)
 
                 func.ShowDialog()
 
