@@ -827,9 +827,9 @@ Public Class Form1
         If ListeCompte_dgv.SelectedCells.Count > 0 Then
 
             ' The grid can be sorted by name, so the table row is taken from the grid row.
-            Dim tempDr As DataRow = CType(ListeCompte_dgv.SelectedCells.Item(0).OwningRow.DataBoundItem, DataRowView).Row
-            Dim nomListe As String = CStr(tempDr(0))
-            Dim listeComptes As String = CStr(tempDr(1))
+            Dim drListe As DataRow = CType(ListeCompte_dgv.SelectedCells.Item(0).OwningRow.DataBoundItem, DataRowView).Row
+            Dim nomListe As String = CStr(drListe(0))
+            Dim listeComptes As String = CStr(drListe(1))
             Using func As New FormListeCompte(nomListe, listeComptes)
 
                 func.ShowDialog()
@@ -843,8 +843,8 @@ Public Class Form1
                         dtListeCompte.Columns.Add("Nom")
                         dtListeCompte.Columns.Add("Liste")
                     End If
-                    tempDr(0) = newElement.Nom
-                    tempDr(1) = newElement.ListeCompte
+                    drListe(0) = newElement.Nom
+                    drListe(1) = newElement.ListeCompte
                     SauvegarderListeCompte(dtListeCompte)
 
                     RefreshGrilleListeCompte()
