@@ -191,8 +191,8 @@ Public Class FormAjoutPerso
         ' Walking backwards keeps the indexes of items not yet visited valid while RemoveAt shifts
         ' the list. Matching is by value, so every entry equal to a selected one goes.
         For i As Integer = Me.rtbDossiers.Items.Count - 1 To 0 Step -1
-            Dim tmpString As String = Me.rtbDossiers.Items(i)
-            If selectedItems.Contains(tmpString) Then
+            Dim dossier As String = Me.rtbDossiers.Items(i)
+            If selectedItems.Contains(dossier) Then
                 Me.rtbDossiers.Items.RemoveAt(i)
             End If
         Next i
