@@ -8,7 +8,7 @@ Imports System.Windows.Forms
 Public Class FormAjoutPerso
 
 #Region "Variables / Constructeur"
-    Private _isModification As Object = False
+    Private _isModification As Boolean = False
     Private _dtParcoursFichiers As DataTable = New DataTable()
 
     ''' <summary>
