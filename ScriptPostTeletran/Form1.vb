@@ -786,7 +786,7 @@ Public Class Form1
     ''' changeWidth is True only from TabControl2_SelectedIndexChanged, which then sets column 0 to
     ''' 200 pixels.
     ''' </summary>
-    Private Sub RefreshGrilleListeCompte(Optional changeWidth As Object = False)
+    Private Sub RefreshGrilleListeCompte(Optional changeWidth As Boolean = False)
         Try
 
             ' Unbound first: Mono ignores a rebind to the same table, whose columns may be new.
