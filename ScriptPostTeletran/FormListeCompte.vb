@@ -73,7 +73,7 @@ Public Class FormListeCompte
 		End If
 	End Sub
 
-	Private Sub Button1_Click(sender As Object, e As EventArgs) Handles sbAdd.Click
+	Private Sub sbAdd_Click(sender As Object, e As EventArgs) Handles sbAdd.Click
 		If String.IsNullOrEmpty(Me.txtToAdd.Text) Then Exit Sub
 		' This check compares the raw text, so variants differing only by spaces are still added.
 		If Not Me.ListBox1.Items.Contains(Me.txtToAdd.Text) Then
