@@ -22,33 +22,33 @@ Partial Class FormModifCompte
 	'Ne la modifiez pas à l'aide de l'éditeur de code.
 	<System.Diagnostics.DebuggerStepThrough()> _
 	Private Sub InitializeComponent()
-		Me.TextBox1 = New System.Windows.Forms.TextBox()
-		Me.Button1 = New System.Windows.Forms.Button()
+		Me.txtCompte = New System.Windows.Forms.TextBox()
+		Me.sbOK = New System.Windows.Forms.Button()
 		Me.SuspendLayout()
 		'
-		'TextBox1
+		'txtCompte
 		'
-		Me.TextBox1.Location = New System.Drawing.Point(12, 22)
-		Me.TextBox1.Name = "TextBox1"
-		Me.TextBox1.Size = New System.Drawing.Size(413, 20)
-		Me.TextBox1.TabIndex = 0
+		Me.txtCompte.Location = New System.Drawing.Point(12, 22)
+		Me.txtCompte.Name = "txtCompte"
+		Me.txtCompte.Size = New System.Drawing.Size(413, 20)
+		Me.txtCompte.TabIndex = 0
 		'
-		'Button1
+		'sbOK
 		'
-		Me.Button1.Location = New System.Drawing.Point(448, 20)
-		Me.Button1.Name = "Button1"
-		Me.Button1.Size = New System.Drawing.Size(75, 23)
-		Me.Button1.TabIndex = 2
-		Me.Button1.Text = "OK"
-		Me.Button1.UseVisualStyleBackColor = True
+		Me.sbOK.Location = New System.Drawing.Point(448, 20)
+		Me.sbOK.Name = "sbOK"
+		Me.sbOK.Size = New System.Drawing.Size(75, 23)
+		Me.sbOK.TabIndex = 2
+		Me.sbOK.Text = "OK"
+		Me.sbOK.UseVisualStyleBackColor = True
 		'
 		'FormModifCompte
 		'
 		Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 		Me.ClientSize = New System.Drawing.Size(535, 55)
-		Me.Controls.Add(Me.Button1)
-		Me.Controls.Add(Me.TextBox1)
+		Me.Controls.Add(Me.sbOK)
+		Me.Controls.Add(Me.txtCompte)
 		Me.KeyPreview = True
 		Me.Name = "FormModifCompte"
 		Me.SizeGripStyle = System.Windows.Forms.SizeGripStyle.Hide
@@ -58,6 +58,6 @@ Partial Class FormModifCompte
 		Me.PerformLayout()
 
 	End Sub
-	Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
-	Friend WithEvents Button1 As System.Windows.Forms.Button
+	Friend WithEvents txtCompte As System.Windows.Forms.TextBox
+	Friend WithEvents sbOK As System.Windows.Forms.Button
 End Class

@@ -4,7 +4,7 @@ Public Class FormModifCompte
 		' This call is required by the designer.
 		InitializeComponent()
 		' Add any initialization after the InitializeComponent() call.
-		Me.TextBox1.Text = stroldCompte
+		Me.txtCompte.Text = stroldCompte
 	End Sub
 
 	''' <summary>
@@ -15,13 +15,13 @@ Public Class FormModifCompte
 			Me.Close()
 		ElseIf e.KeyCode = Keys.Enter Then
 			' The text is returned as typed; cleaning happens only on save.
-			Me.Tag = Me.TextBox1.Text
+			Me.Tag = Me.txtCompte.Text
 			Me.Close()
 		End If
 	End Sub
 
-	Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-		Me.Tag = Me.TextBox1.Text
+	Private Sub sbOK_Click(sender As Object, e As EventArgs) Handles sbOK.Click
+		Me.Tag = Me.txtCompte.Text
 		Me.Close()
 	End Sub
 End Class
