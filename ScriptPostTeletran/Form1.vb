@@ -191,10 +191,9 @@ Public Class Form1
 
                 End Try
             End If
-            Dim arrayDossiers As String = strDossE
-            If Not String.IsNullOrEmpty(arrayDossiers) Then
+            If Not String.IsNullOrEmpty(strDossE) Then
 
-                Dim elementsDossier As String() = arrayDossiers.Split((General.separatorFolders))
+                Dim elementsDossier As String() = strDossE.Split((General.separatorFolders))
                 For Each elementString As String In elementsDossier
                     Dim newDrow As DataRow = tableFoldersDecoupageDuplication.NewRow()
                     newDrow.Item(0) = elementString
@@ -232,10 +231,9 @@ Public Class Form1
 
                 End Try
             End If
-            Dim arrayScanFolder As String = strScan
-            If Not String.IsNullOrEmpty(arrayScanFolder) Then
+            If Not String.IsNullOrEmpty(strScan) Then
 
-                Dim elementsScanFolder As String() = arrayScanFolder.Split((General.separatorFolders))
+                Dim elementsScanFolder As String() = strScan.Split((General.separatorFolders))
                 For Each elementString As String In elementsScanFolder
                     ScanFolder_lbListeDossiers.Items.Add(elementString)
                 Next
