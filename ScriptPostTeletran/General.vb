@@ -264,8 +264,7 @@ Public Module General
             Else
                 ' Takes characters 3-7, 12-16 and 22-32, which also gives a 21-character key. Only
                 ' a line shorter than 3 characters returns an empty string.
-                Dim NumCompte As String = Mid(ligneEnCours, 3, 5) + Mid(ligneEnCours, 12, 5) + Mid(ligneEnCours, 22, 11)
-                Return NumCompte
+                Return Mid(ligneEnCours, 3, 5) + Mid(ligneEnCours, 12, 5) + Mid(ligneEnCours, 22, 11)
             End If
         Catch ex As Exception
             AddLog($"Erreur lors de la récupération du numéro de compte : {ex.Message}{ex.StackTrace}", EnumLevelLog.Error)
@@ -2328,9 +2327,7 @@ Public Module General
         Dim regex_pattern As String = "[\x00-\x08\x0B\x0C\x0E-\x1F]"
 
         ' Remove special characters from a string
-        Dim sr As String = Regex.Replace(str, regex_pattern, String.Empty, RegexOptions.Compiled)
-
-        Return sr
+        Return Regex.Replace(str, regex_pattern, String.Empty, RegexOptions.Compiled)
     End Function
 
     ''' <summary>

@@ -8,8 +8,7 @@ Public Class GlobalSettings
     Public Shared skipExtensions As New List(Of String) From {}
 
     Public Shared Function GetNewFilesFromDirectory(folder As String, Optional pattern As String = "*.*") As Integer
-        Dim nbFiles As Integer = GetFilesFromDirectory(folder, pattern).Count
-        Return nbFiles
+        Return GetFilesFromDirectory(folder, pattern).Count
     End Function
 
     Public Shared Function GetFilesFromDirectory(folder As String, Optional pattern As String = "*.*") As List(Of String)

@@ -99,79 +99,68 @@ Public Class Parametres
             Dim fileIni As New FileIni
             ' Convert.ToBoolean accepts only "True" or "False" in any case, unlike CBool, which
             ' also takes numbers. ModeSimple is enabled when the key is missing.
-            Dim optionModeSimpleActive As Boolean = Convert.ToBoolean(fileIni.Read("ModeSimple", CStr(True)))
-            Return optionModeSimpleActive
+            Return Convert.ToBoolean(fileIni.Read("ModeSimple", CStr(True)))
         End Get
     End Property
     Public Shared ReadOnly Property ModeSimple_ExecuterScript As Boolean
         Get
             Dim fileIni As New FileIni
-            Dim optionExecuterScript As Boolean = Convert.ToBoolean(fileIni.Read("ModeSimple_chkExecuterScript", "False"))
-            Return optionExecuterScript
+            Return Convert.ToBoolean(fileIni.Read("ModeSimple_chkExecuterScript", "False"))
         End Get
     End Property
     Public Shared ReadOnly Property ModeSimple_txtCheminCompletScript As String
         Get
             Dim fileIni As New FileIni
-            Dim optionCheminScript As String = fileIni.Read("ModeSimple_txtCheminCompletScript", "")
-            Return optionCheminScript
+            Return fileIni.Read("ModeSimple_txtCheminCompletScript", "")
         End Get
     End Property
     Public Shared ReadOnly Property Decoup_DecouperLesFichiers As Boolean
         Get
             Dim fileIni As New FileIni
-            Dim optionDecoupFichiers As Boolean = Convert.ToBoolean(fileIni.Read("Decoup_chkDecouperLesFichiers", "False"))
-            Return optionDecoupFichiers
+            Return Convert.ToBoolean(fileIni.Read("Decoup_chkDecouperLesFichiers", "False"))
         End Get
     End Property
     Public Shared ReadOnly Property Decoup_ModifierExtensionFichier As Boolean
         Get
             Dim fileIni As New FileIni
-            Dim optionModifierExtension As Boolean = CBool(fileIni.Read("Decoup_chkModifierExtensionFichiersDecoupes", "False"))
-            Return optionModifierExtension
+            Return CBool(fileIni.Read("Decoup_chkModifierExtensionFichiersDecoupes", "False"))
         End Get
     End Property
     Public Shared ReadOnly Property Decoup_ConserverFichierOrigine As Boolean
         Get
             Dim fileIni As New FileIni
-            Dim option_Decoup_ConserverFichierOrigine As Boolean = CBool(fileIni.Read("Decoup_ConserverFichierOrigine", "False"))
-            Return option_Decoup_ConserverFichierOrigine
+            Return CBool(fileIni.Read("Decoup_ConserverFichierOrigine", "False"))
         End Get
     End Property
     Public Shared ReadOnly Property Decoup_ExtensionFichierDecoupe As String
         Get
             Dim fileIni As New FileIni
-            Dim optionExtensionFichier As String = fileIni.Read("Decoup_txtExtension", "")
-            Return optionExtensionFichier
+            Return fileIni.Read("Decoup_txtExtension", "")
         End Get
     End Property
     Public Shared ReadOnly Property Dupli_ConserverFichierOrigine As Boolean
         Get
             Dim fileIni As New FileIni
-            Dim option_Dupli_ConserverFichierOrigine As Boolean = CBool(fileIni.Read("Dupli_chkConserverFichierOrigine", "False"))
-            Return option_Dupli_ConserverFichierOrigine
+            Return CBool(fileIni.Read("Dupli_chkConserverFichierOrigine", "False"))
         End Get
     End Property
     Public Shared ReadOnly Property Dupli_ModifierExtension As Boolean
         Get
             Dim fileIni As New FileIni
-            Dim optionModifierExtension As Boolean = CBool(fileIni.Read("Dupli_chkModifierExtension", "False"))
-            Return optionModifierExtension
+            Return CBool(fileIni.Read("Dupli_chkModifierExtension", "False"))
         End Get
     End Property
 
     Public Shared ReadOnly Property Dupli_ExtensionFichier As String
         Get
             Dim fileIni As New FileIni
-            Dim optionExtensionFichier As String = fileIni.Read("Dupli_txtExtension", "")
-            Return optionExtensionFichier
+            Return fileIni.Read("Dupli_txtExtension", "")
         End Get
     End Property
     Public Shared ReadOnly Property Dupli_DupliquerLesFichiers As Boolean
         Get
             Dim fileIni As New FileIni
-            Dim optionDupliFichiers As Boolean = CBool(fileIni.Read("Dupli_chkDupliquer", "False"))
-            Return optionDupliFichiers
+            Return CBool(fileIni.Read("Dupli_chkDupliquer", "False"))
         End Get
     End Property
     Public Shared ReadOnly Property ScanFolder_Dossiers As List(Of String)
@@ -226,8 +215,7 @@ Public Class Parametres
             Dim fileIni As New FileIni
             ' Compared case-insensitively with file names without extension; an empty value
             ' leaves no name out.
-            Dim valeur As String = fileIni.Read("ScanFolder_txtSuffixeFichiersDecoupes", "")
-            Return valeur
+            Return fileIni.Read("ScanFolder_txtSuffixeFichiersDecoupes", "")
         End Get
     End Property
     Public Shared ReadOnly Property ScanFolder_txtExtensionToScan As String
@@ -235,8 +223,7 @@ Public Class Parametres
             Dim fileIni As New FileIni
             ' Passed as the search pattern to Directory.GetFiles, so it takes wildcards such as
             ' "*.txt", not a bare extension.
-            Dim valeur As String = fileIni.Read("ScanFolder_txtExtensionToScan", "")
-            Return valeur
+            Return fileIni.Read("ScanFolder_txtExtensionToScan", "")
         End Get
     End Property
 
