@@ -76,7 +76,7 @@ Public Class Parametres
             Dim listeActions As New List(Of FormAjoutPerso.ElementsFormAjoutPerso)
             Try
                 Dim fileIni As New FileIni
-                Dim listeActionsInFileIni As String = Convert.ToString(fileIni.Read("dtActionsPersonnalisees", ""))
+                Dim listeActionsInFileIni As String = fileIni.Read("dtActionsPersonnalisees", "")
                 Dim listeActionsXmlStr As String = String.Empty
                 ' Stored as Base64 of UTF-8 XML for a DocumentElement. Each row's InfoPerso is
                 ' itself an XML-serialised ElementsFormAjoutPerso, so reading is two-level.
