@@ -60,7 +60,7 @@ Partial Class Form1
         Me.Label1 = New System.Windows.Forms.Label()
         Me.TabPage6 = New System.Windows.Forms.TabPage()
         Me.sbRefreshLogs = New System.Windows.Forms.Button()
-        Me.Button2 = New System.Windows.Forms.Button()
+        Me.sbParcourirFichierTest = New System.Windows.Forms.Button()
         Me.rtbLogs = New System.Windows.Forms.RichTextBox()
         Me.sbPurger = New System.Windows.Forms.Button()
         Me.sbTester = New System.Windows.Forms.Button()
@@ -467,7 +467,7 @@ Partial Class Form1
         'TabPage6
         '
         Me.TabPage6.Controls.Add(Me.sbRefreshLogs)
-        Me.TabPage6.Controls.Add(Me.Button2)
+        Me.TabPage6.Controls.Add(Me.sbParcourirFichierTest)
         Me.TabPage6.Controls.Add(Me.rtbLogs)
         Me.TabPage6.Controls.Add(Me.sbPurger)
         Me.TabPage6.Controls.Add(Me.sbTester)
@@ -491,15 +491,15 @@ Partial Class Form1
         Me.sbRefreshLogs.Text = "Rafraichir"
         Me.sbRefreshLogs.UseVisualStyleBackColor = True
         '
-        'Button2
+        'sbParcourirFichierTest
         '
-        Me.Button2.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
-        Me.Button2.Location = New System.Drawing.Point(466, 21)
-        Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(29, 23)
-        Me.Button2.TabIndex = 7
-        Me.Button2.Text = "..."
-        Me.Button2.UseVisualStyleBackColor = True
+        Me.sbParcourirFichierTest.Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right
+        Me.sbParcourirFichierTest.Location = New System.Drawing.Point(466, 21)
+        Me.sbParcourirFichierTest.Name = "sbParcourirFichierTest"
+        Me.sbParcourirFichierTest.Size = New System.Drawing.Size(29, 23)
+        Me.sbParcourirFichierTest.TabIndex = 7
+        Me.sbParcourirFichierTest.Text = "..."
+        Me.sbParcourirFichierTest.UseVisualStyleBackColor = True
         '
         'rtbLogs
         '
@@ -942,7 +942,7 @@ Partial Class Form1
     Friend WithEvents txtNomFichierTest As TextBox
     Friend WithEvents Label3 As Label
     Friend WithEvents rtbLogs As RichTextBox
-    Friend WithEvents Button2 As Button
+    Friend WithEvents sbParcourirFichierTest As Button
     Friend WithEvents OpenFileDialog1 As OpenFileDialog
     Friend WithEvents sbRefreshLogs As Button
     Friend WithEvents lblResult As Label

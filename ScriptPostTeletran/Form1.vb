@@ -912,7 +912,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub Button2_Click_1(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub sbParcourirFichierTest_Click(sender As Object, e As EventArgs) Handles sbParcourirFichierTest.Click
         If OpenFileDialog1.ShowDialog = DialogResult.OK Then
             txtNomFichierTest.Text = OpenFileDialog1.FileName
             Dim fichier As New FileIni
