@@ -1103,7 +1103,7 @@ Public Class Form1
         Decoup_txtExtension.Enabled = Decoup_chkModifierExtensionFichiersDecoupes.Checked
     End Sub
 
-    Private Sub Decoup_btnAddFolder_Click_1(sender As Object, e As EventArgs) Handles Decoup_btnAddFolder.Click
+    Private Sub Decoup_btnAddFolder_Click(sender As Object, e As EventArgs) Handles Decoup_btnAddFolder.Click
         Using func As New FormAjoutDossier
             func.ShowDialog()
             If func.Tag IsNot Nothing Then
