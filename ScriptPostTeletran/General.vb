@@ -1942,7 +1942,7 @@ Public Module General
         isActionEffectuee = False
         isConditionRemplie = False
 
-        ' #### Etape 1 : On vérifie qu'au moins une sélection de condition est vraie
+        ' On vérifie qu'au moins une sélection de condition est vraie
         ' Sinon, on peut ignorer le traitement suivant
         Try
             AddLog("Traitement personnalisé : Action de parcours de fichier")
