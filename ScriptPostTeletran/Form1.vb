@@ -321,12 +321,12 @@ Public Class Form1
 
 #Region "Actions Personnalisées"
     Private Sub Perso_sbAdd_Click(sender As Object, e As EventArgs) Handles Perso_sbAdd.Click
-        Using func As New FormAjoutPerso
-            func.ShowDialog()
+        Using frm As New FormAjoutPerso
+            frm.ShowDialog()
             ' The dialogs return their result in Tag. Nothing means there is nothing to add or
             ' change.
-            If func.Tag IsNot Nothing Then
-                Dim newElement As FormAjoutPerso.ElementsFormAjoutPerso = DirectCast(func.Tag, FormAjoutPerso.ElementsFormAjoutPerso)
+            If frm.Tag IsNot Nothing Then
+                Dim newElement As FormAjoutPerso.ElementsFormAjoutPerso = DirectCast(frm.Tag, FormAjoutPerso.ElementsFormAjoutPerso)
                 If dtActionsPersonnalisees Is Nothing Then
                     dtActionsPersonnalisees = New DataTable
                 End If
@@ -748,11 +748,11 @@ Public Class Form1
 
 #Region "Liste de Comptes"
     Private Sub ListeCompte_sbAjouter_Click(sender As Object, e As EventArgs) Handles ListeCompte_sbAjouter.Click
-        Using func As New FormListeCompte
-            func.ShowDialog()
+        Using frm As New FormListeCompte
+            frm.ShowDialog()
 
-            If func.Tag IsNot Nothing Then
-                Dim newElement As FormListeCompte.ElementsFormListeCompte = DirectCast(func.Tag, FormListeCompte.ElementsFormListeCompte)
+            If frm.Tag IsNot Nothing Then
+                Dim newElement As FormListeCompte.ElementsFormListeCompte = DirectCast(frm.Tag, FormListeCompte.ElementsFormListeCompte)
                 Dim serializedString As String = General.SerializeObjectToXML(newElement, GetType(FormListeCompte.ElementsFormListeCompte))
 
 
@@ -828,12 +828,12 @@ Public Class Form1
             Dim drListe As DataRow = CType(ListeCompte_dgv.SelectedCells.Item(0).OwningRow.DataBoundItem, DataRowView).Row
             Dim nomListe As String = CStr(drListe(0))
             Dim listeComptes As String = CStr(drListe(1))
-            Using func As New FormListeCompte(nomListe, listeComptes)
+            Using frm As New FormListeCompte(nomListe, listeComptes)
 
-                func.ShowDialog()
+                frm.ShowDialog()
 
-                If func.Tag IsNot Nothing Then
-                    Dim newElement As FormListeCompte.ElementsFormListeCompte = DirectCast(func.Tag, FormListeCompte.ElementsFormListeCompte)
+                If frm.Tag IsNot Nothing Then
+                    Dim newElement As FormListeCompte.ElementsFormListeCompte = DirectCast(frm.Tag, FormListeCompte.ElementsFormListeCompte)
                     Dim serializedString As String = General.SerializeObjectToXML(newElement, GetType(FormListeCompte.ElementsFormListeCompte))
 
                     If dtListeCompte.Columns.Count = 0 Then
@@ -976,10 +976,10 @@ Public Class Form1
     End Sub
 
     Private Sub ScanFolder_sbAdd_Click(sender As Object, e As EventArgs) Handles ScanFolder_sbAdd.Click
-        Using func As New FormAjoutDossier
-            func.ShowDialog()
-            If func.Tag IsNot Nothing Then
-                Dim folder As String = General.TransformeCStr(func.Tag, False, True)
+        Using frm As New FormAjoutDossier
+            frm.ShowDialog()
+            If frm.Tag IsNot Nothing Then
+                Dim folder As String = General.TransformeCStr(frm.Tag, False, True)
                 If Not String.IsNullOrEmpty(folder) Then
                     ' Duplicates are skipped by exact text comparison.
                     If ScanFolder_lbListeDossiers.Items.Contains(folder) = False Then
@@ -1104,10 +1104,10 @@ Public Class Form1
     End Sub
 
     Private Sub Decoup_btnAddFolder_Click(sender As Object, e As EventArgs) Handles Decoup_btnAddFolder.Click
-        Using func As New FormAjoutDossier
-            func.ShowDialog()
-            If func.Tag IsNot Nothing Then
-                Dim folder As String = General.TransformeCStr(func.Tag, False, True)
+        Using frm As New FormAjoutDossier
+            frm.ShowDialog()
+            If frm.Tag IsNot Nothing Then
+                Dim folder As String = General.TransformeCStr(frm.Tag, False, True)
                 If Not String.IsNullOrEmpty(folder) Then
                     Dim dr As DataRow = tableFoldersDecoupageDuplication.NewRow()
                     ' Name and Path get the same folder. Enregistrer saves only column 0, so the
@@ -1175,10 +1175,10 @@ Public Class Form1
     End Sub
 
     Private Sub divers_sbChangeDossier_Click(sender As Object, e As EventArgs) Handles divers_sbChangeDossier.Click
-        Using func As New FormAjoutDossier
-            func.ShowDialog()
-            If func.Tag IsNot Nothing Then
-                Dim folder As String = General.TransformeCStr(func.Tag, False, True)
+        Using frm As New FormAjoutDossier
+            frm.ShowDialog()
+            If frm.Tag IsNot Nothing Then
+                Dim folder As String = General.TransformeCStr(frm.Tag, False, True)
                 If Not String.IsNullOrEmpty(folder) Then
                     divers_txtNouveauDossier.Text = folder
                 End If
