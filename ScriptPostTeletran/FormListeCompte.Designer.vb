@@ -29,7 +29,7 @@ Partial Class FormListeCompte
         Me.sbEnregistrer = New System.Windows.Forms.Button()
         Me.Label2 = New System.Windows.Forms.Label()
         Me.sbAdd = New System.Windows.Forms.Button()
-        Me.ListBox1 = New System.Windows.Forms.ListBox()
+        Me.lbComptes = New System.Windows.Forms.ListBox()
         Me.txtToAdd = New System.Windows.Forms.TextBox()
         Me.Label3 = New System.Windows.Forms.Label()
         Me.sbRemove = New System.Windows.Forms.Button()
@@ -92,16 +92,16 @@ Partial Class FormListeCompte
         Me.sbAdd.Text = "Ajouter"
         Me.sbAdd.UseVisualStyleBackColor = True
         '
-        'ListBox1
+        'lbComptes
         '
-        Me.ListBox1.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+        Me.lbComptes.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ListBox1.FormattingEnabled = True
-        Me.ListBox1.Location = New System.Drawing.Point(15, 138)
-        Me.ListBox1.Name = "ListBox1"
-        Me.ListBox1.Size = New System.Drawing.Size(508, 160)
-        Me.ListBox1.TabIndex = 7
+        Me.lbComptes.FormattingEnabled = True
+        Me.lbComptes.Location = New System.Drawing.Point(15, 138)
+        Me.lbComptes.Name = "lbComptes"
+        Me.lbComptes.Size = New System.Drawing.Size(508, 160)
+        Me.lbComptes.TabIndex = 7
         '
         'txtToAdd
         '
@@ -138,7 +138,7 @@ Partial Class FormListeCompte
         Me.ClientSize = New System.Drawing.Size(535, 346)
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.txtToAdd)
-        Me.Controls.Add(Me.ListBox1)
+        Me.Controls.Add(Me.lbComptes)
         Me.Controls.Add(Me.sbRemove)
         Me.Controls.Add(Me.sbAdd)
         Me.Controls.Add(Me.Label2)
@@ -163,7 +163,7 @@ Partial Class FormListeCompte
     Friend WithEvents Label2 As System.Windows.Forms.Label
     Friend WithEvents sbAdd As System.Windows.Forms.Button
     Friend WithEvents sbRemove As System.Windows.Forms.Button
-    Friend WithEvents ListBox1 As System.Windows.Forms.ListBox
+    Friend WithEvents lbComptes As System.Windows.Forms.ListBox
     Friend WithEvents txtToAdd As System.Windows.Forms.TextBox
     Friend WithEvents Label3 As System.Windows.Forms.Label
 End Class

@@ -13,7 +13,7 @@ Public Class FormListeCompte
 		' Entries are not cleaned here. sbEnregistrer_Click strips spaces and line breaks from
 		' every item before returning the list.
 		For Each item As String In Liste.Split(Environment.NewLine)
-			Me.ListBox1.Items.Add(item)
+			Me.lbComptes.Items.Add(item)
 		Next
 		' The name is locked when an existing list is being edited.
 		Me.txtNomListe.Enabled = False
@@ -39,14 +39,14 @@ Public Class FormListeCompte
 		If String.IsNullOrEmpty(Me.txtNomListe.Text) Then
 			MessageBox.Show("Vous devez renseigner un nom de liste", "Renseigner un nom", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 			Me.txtNomListe.Focus()
-		ElseIf Me.ListBox1.Items.Count = 0 Then
+		ElseIf Me.lbComptes.Items.Count = 0 Then
 			MessageBox.Show("Vous devez renseigner au moins un numéro de compte", "Renseigner un numéro de compte", MessageBoxButtons.OK, MessageBoxIcon.Warning)
 			Me.txtToAdd.Focus()
 		Else
 			Dim FormResult = New ElementsFormListeCompte
 			FormResult.Nom = Me.txtNomListe.Text
 			Dim ListeTemp = New List(Of String)
-			For Each item As String In Me.ListBox1.Items
+			For Each item As String In Me.lbComptes.Items
 				item = item.Replace(Environment.NewLine, "")
 				item = item.Replace(vbCrLf, "")
 				item = item.Replace(vbCr, "")
@@ -76,34 +76,34 @@ Public Class FormListeCompte
 	Private Sub sbAdd_Click(sender As Object, e As EventArgs) Handles sbAdd.Click
 		If String.IsNullOrEmpty(Me.txtToAdd.Text) Then Exit Sub
 		' This check compares the raw text, so variants differing only by spaces are still added.
-		If Not Me.ListBox1.Items.Contains(Me.txtToAdd.Text) Then
-			Me.ListBox1.Items.Add(Me.txtToAdd.Text)
+		If Not Me.lbComptes.Items.Contains(Me.txtToAdd.Text) Then
+			Me.lbComptes.Items.Add(Me.txtToAdd.Text)
 		End If
 	End Sub
 
 	Private Sub sbRemove_Click(sender As Object, e As EventArgs) Handles sbRemove.Click
-		Dim SelectedItems As ListBox.SelectedObjectCollection = Me.ListBox1.SelectedItems
+		Dim SelectedItems As ListBox.SelectedObjectCollection = Me.lbComptes.SelectedItems
 		' Going backwards keeps the indexes not yet visited valid after RemoveAt. Every item whose
 		' text matches a selected one is removed.
-		For index As Integer = Me.ListBox1.Items.Count - 1 To 0 Step -1
-			Dim item As String = CStr(Me.ListBox1.Items(index))
+		For index As Integer = Me.lbComptes.Items.Count - 1 To 0 Step -1
+			Dim item As String = CStr(Me.lbComptes.Items(index))
 			If SelectedItems.Contains(item) Then
-				Me.ListBox1.Items.RemoveAt(index)
+				Me.lbComptes.Items.RemoveAt(index)
 			End If
 		Next
 	End Sub
 
-	Private Sub ListBox1_DoubleClick(sender As Object, e As EventArgs) Handles ListBox1.DoubleClick
-		Dim index As Integer = Me.ListBox1.SelectedIndex
+	Private Sub lbComptes_DoubleClick(sender As Object, e As EventArgs) Handles lbComptes.DoubleClick
+		Dim index As Integer = Me.lbComptes.SelectedIndex
 		If index < 0 Then Exit Sub
-		Dim value As String = CStr(Me.ListBox1.Items(index))
+		Dim value As String = CStr(Me.lbComptes.Items(index))
 		Using frm As New FormModifCompte(value)
 			frm.ShowDialog()
 			' Tag is Nothing when the dialog was closed with Escape, so the entry is left
 			' unchanged.
 			Dim NewCompte As String = CStr(frm.Tag)
 			If Not String.IsNullOrEmpty(NewCompte) Then
-				If index >= 0 Then Me.ListBox1.Items(index) = NewCompte
+				If index >= 0 Then Me.lbComptes.Items(index) = NewCompte
 			End If
 		End Using
 	End Sub
