@@ -12,8 +12,8 @@ Public Class MyLog
         GlobalContext.Properties("PrefixeBdd") = PrefixeBdd
         ' Example: "ScriptPostTeletrans" with "X" gives "ScriptPostTeletrans_X"; with no extra
         ' info the service type is used alone.
-        Dim ts As String = If(String.IsNullOrEmpty(InfosAdditionnelles), TypeServicePP, String.Format("{0}_{1}", TypeServicePP, InfosAdditionnelles))
-        GlobalContext.Properties("TypeService") = ts
+        Dim typeService As String = If(String.IsNullOrEmpty(InfosAdditionnelles), TypeServicePP, String.Format("{0}_{1}", TypeServicePP, InfosAdditionnelles))
+        GlobalContext.Properties("TypeService") = typeService
         ' ConfigureAndWatch reloads the configuration whenever the file changes, so edits take
         ' effect without a restart.
         log4net.Config.XmlConfigurator.ConfigureAndWatch(New FileInfo(log4netConfigFile))
