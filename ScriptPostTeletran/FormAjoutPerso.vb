@@ -514,26 +514,26 @@ Public Class FormAjoutPerso
                         _dtParcoursFichiers.Columns.Add("TypeAction", GetType(String))
                     End If
 
-                    Dim row2 As DataRow = _dtParcoursFichiers.Rows(index)
+                    Dim rowModifiee As DataRow = _dtParcoursFichiers.Rows(index)
 
-                    row2("RawData") = General.SerializeObjectToXML(elements, GetType(FormParcoursFichier.ElementsFormParcoursFichier))
-                    row2("ListeDesComptes") = elements.cboListeComptes
+                    rowModifiee("RawData") = General.SerializeObjectToXML(elements, GetType(FormParcoursFichier.ElementsFormParcoursFichier))
+                    rowModifiee("ListeDesComptes") = elements.cboListeComptes
                     If elements.chkDossierDestination Then
-                        row2("DossierDestination") = elements.txtDossierDestination
+                        rowModifiee("DossierDestination") = elements.txtDossierDestination
                     Else
-                        row2("DossierDestination") = "Inchangé"
+                        rowModifiee("DossierDestination") = "Inchangé"
                     End If
                     If elements.chkNomFichierDestination Then
-                        row2("CheminDestination") = elements.txtNomFichierDestination
+                        rowModifiee("CheminDestination") = elements.txtNomFichierDestination
                     Else
-                        row2("CheminDestination") = "Inchangé"
+                        rowModifiee("CheminDestination") = "Inchangé"
                     End If
                     If elements.chkExtensionDestination Then
-                        row2("ExtensionDestination") = elements.txtExtensionDestination
+                        rowModifiee("ExtensionDestination") = elements.txtExtensionDestination
                     Else
-                        row2("ExtensionDestination") = "Inchangée"
+                        rowModifiee("ExtensionDestination") = "Inchangée"
                     End If
-                    row2("TypeAction") = If(elements.rbEcraserFichierExistant, "Ecraser le fichier existant", "Ecrire à la suite du fichier")
+                    rowModifiee("TypeAction") = If(elements.rbEcraserFichierExistant, "Ecraser le fichier existant", "Ecrire à la suite du fichier")
                     ' After an edit, the whole rule goes through save. If it passes validation the
                     ' dialog sets Tag and closes; otherwise a warning is shown and the form stays
                     ' open.
