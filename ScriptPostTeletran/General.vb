@@ -843,8 +843,8 @@ Public Module General
             ' Without one, the camt.053.001.02 default stays.
             If (Not dico Is Nothing) Then
                 For Each item In dico
-                    If (item.Value.ToString().Trim.ToLower.StartsWith("urn")) Then
-                        [nameSpace] = item.Value.ToString().Trim.ToLower
+                    If (item.Value.Trim.ToLower.StartsWith("urn")) Then
+                        [nameSpace] = item.Value.Trim.ToLower
                         Exit For
                     End If
                 Next
@@ -1072,8 +1072,8 @@ Public Module General
             ' Donc il faut initialiser le Namespace avec le contenu trouvé dans le dico si présent
             If (Not dico Is Nothing) Then
                 For Each item In dico
-                    If (item.Value.ToString().Trim.ToLower.StartsWith("urn")) Then
-                        [nameSpace] = item.Value.ToString().Trim.ToLower
+                    If (item.Value.Trim.ToLower.StartsWith("urn")) Then
+                        [nameSpace] = item.Value.Trim.ToLower
                         Exit For
                     End If
                 Next
