@@ -2016,13 +2016,8 @@ Public Module General
                 Dim strDataElementsForm As String = TransformeCStr(row(0), False)
                 Dim elts As ElementsFormParcoursFichier = DeserializeXMLToObject(strDataElementsForm, GetType(ElementsFormParcoursFichier))
 
-                Dim listeCompte As String = elts.cboListeComptes
-                Dim chkDossierDestination As Boolean = elts.chkDossierDestination
                 Dim chkExtensionDestination As Boolean = elts.chkExtensionDestination
                 Dim chkNomFichierDestination As Boolean = elts.chkNomFichierDestination
-                Dim rbEcraserFichierExistant As Boolean = elts.rbEcraserFichierExistant
-                Dim rbEcrireALaSuite As Boolean = elts.rbEcrireALaSuite
-                Dim txtDossierDestination As String = elts.txtDossierDestination
                 Dim txtExtensionDestination As String = elts.txtExtensionDestination
 
                 Dim strExtensionDestination As String = System.IO.Path.GetExtension(CheminCompletFichier)
