@@ -21,25 +21,23 @@ namespace LanteNoDll
                 throw new Exception("Certificat PublicKeyLanteNoSeo non trouvé : " + publicKeyPath + " invalid path");
             }
 
-            X509Certificate2 insightsTurboExe = new X509Certificate2(publicKeyPath);
-
-            return insightsTurboExe;
+            return new X509Certificate2(publicKeyPath);
         }
 
-        public static string Encrypt(string strDataToSign)
+        public static string Encrypt(string strDataToEncrypt)
         {
-            return Encrypt(Encoding.UTF8.GetBytes(strDataToSign));
+            return Encrypt(Encoding.UTF8.GetBytes(strDataToEncrypt));
         }
 
-        public static string Encrypt(byte[] dataToSign)
+        public static string Encrypt(byte[] dataToEncrypt)
         {
             X509Certificate2 certSeo = GetCertificatSeo();
             RSACryptoServiceProvider csp = (RSACryptoServiceProvider)certSeo.PublicKey.Key;
 
-            return Convert.ToBase64String(csp.Encrypt(dataToSign, true));
+            return Convert.ToBase64String(csp.Encrypt(dataToEncrypt, true));
         }
 
-        public static byte[] Decrypt(string dataToEncrypt, ref string err)
+        public static byte[] Decrypt(string strDataToDecrypt, ref string err)
         {
             try
             {
@@ -63,7 +61,7 @@ namespace LanteNoDll
 
                 RSACryptoServiceProvider csp = (RSACryptoServiceProvider)certSeo.PrivateKey;
 
-                byte[] dataToDecrypt = Convert.FromBase64String(dataToEncrypt);
+                byte[] dataToDecrypt = Convert.FromBase64String(strDataToDecrypt);
                 byte[] plainData = csp.Decrypt(dataToDecrypt, true);
                 return plainData;
             }
