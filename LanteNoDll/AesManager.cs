@@ -367,9 +367,7 @@ namespace LanteNoDll
 
             string PASS_PHRASE = "PASS_PHRASE_PLACEHOLDER";
             Rfc2898DeriveBytes DeriveBytes = new Rfc2898DeriveBytes(PASS_PHRASE, salt, 100);
-            byte[] KEY = DeriveBytes.GetBytes(32);
-
-            return KEY;
+            return DeriveBytes.GetBytes(32);
         }
 
         public static byte[] GenerateKey(out byte[] iv)
@@ -385,9 +383,7 @@ namespace LanteNoDll
             Rfc2898DeriveBytes DeriveBytes = new Rfc2898DeriveBytes(PASS_PHRASE, salt, 100);
             iv = DeriveBytes.GetBytes(16);
 
-            byte[] KEY = DeriveBytes.GetBytes(32);
-
-            return KEY;
+            return DeriveBytes.GetBytes(32);
         }
     }
 }

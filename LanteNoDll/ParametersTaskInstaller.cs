@@ -45,9 +45,8 @@ namespace LanteNoDll
                     }
 
                     var dateVal = DateTime.Today;
-                    var dateFinale = new DateTime(dateVal.Year, dateVal.Month, dateVal.Day,
+                    return new DateTime(dateVal.Year, dateVal.Month, dateVal.Day,
                         heures, minutes, secondes);
-                    return dateFinale;
 
                 }
                 else

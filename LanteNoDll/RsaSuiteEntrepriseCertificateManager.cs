@@ -62,8 +62,7 @@ namespace LanteNoDll
                 RSACryptoServiceProvider csp = (RSACryptoServiceProvider)certSeo.PrivateKey;
 
                 byte[] dataToDecrypt = Convert.FromBase64String(strDataToDecrypt);
-                byte[] plainData = csp.Decrypt(dataToDecrypt, true);
-                return plainData;
+                return csp.Decrypt(dataToDecrypt, true);
             }
             catch (Exception ex)
             {
