@@ -52,9 +52,8 @@ namespace LanteNoDll
                     ExportXmlPublicKey(rsa);
                 }
             }
-            catch (Exception ex)
+            catch (Exception)
             {
-                _ = ex.Message;
                 return false;
             }
 
