@@ -395,13 +395,13 @@ namespace LanteNoDll
             {
                 // On lance le script par rafales de 10 fichiers
                 var listFilesBySet = SplitList(fichiersTraites, 10);
-                bool isFirstScriptSet = false;
+                bool isFirstScriptSetStarted = false;
                 foreach (var filesSet in listFilesBySet)
                 {
                     // not the first file set, we have to wait
-                    if (!isFirstScriptSet)
+                    if (!isFirstScriptSetStarted)
                     {
-                        isFirstScriptSet = true;
+                        isFirstScriptSetStarted = true;
                     }
                     else
                     {
