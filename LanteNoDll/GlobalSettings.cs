@@ -499,9 +499,8 @@ namespace LanteNoDll
         {
             try
             {
-                var pathFile = Path.Combine(PathIni);
                 var textToWrite = IniParams.FICHIER_CONFIG_DANS_USERS_PUBLIC + "=" + (isConfigFileInPublic ? "1" : "0");
-                File.WriteAllText(pathFile,textToWrite);
+                File.WriteAllText(PathIni,textToWrite);
             }
             catch (Exception e)
             {
