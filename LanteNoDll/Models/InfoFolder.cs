@@ -15,16 +15,16 @@ namespace LanteNoDll.Models
 
         public InfoFolder(string lineConfig)
         {
-            string[] folderPaths = lineConfig.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
+            string[] configValues = lineConfig.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries);
 
-            if (!Directory.Exists(folderPaths[0]))
+            if (!Directory.Exists(configValues[0]))
             {
                 throw new Exception("Invalid folder path");
             }
 
-            Path = folderPaths[0];
+            Path = configValues[0];
             Name = System.IO.Path.GetFileName(Path);
-            Pattern = folderPaths.Length > 1 ? folderPaths[1] : "*.*";
+            Pattern = configValues.Length > 1 ? configValues[1] : "*.*";
             NbFiles = GlobalSettings.GetNewFilesFromDirectory(Path, Pattern);
         }
 
