@@ -25,15 +25,15 @@ namespace LanteNoDll
 
             byte[] result;
 
-            using (AesCryptoServiceProvider AesCryptoServiceProvider = new AesCryptoServiceProvider())
+            using (AesCryptoServiceProvider aesCryptoServiceProvider = new AesCryptoServiceProvider())
             {
-                AesCryptoServiceProvider.KeySize = Key.Length * 8;
-                AesCryptoServiceProvider.BlockSize = 128;
+                aesCryptoServiceProvider.KeySize = Key.Length * 8;
+                aesCryptoServiceProvider.BlockSize = 128;
 
-                AesCryptoServiceProvider.Key = Key;
-                AesCryptoServiceProvider.IV = IV;
+                aesCryptoServiceProvider.Key = Key;
+                aesCryptoServiceProvider.IV = IV;
 
-                ICryptoTransform encryptor = AesCryptoServiceProvider.CreateEncryptor(AesCryptoServiceProvider.Key, AesCryptoServiceProvider.IV);
+                ICryptoTransform encryptor = aesCryptoServiceProvider.CreateEncryptor(aesCryptoServiceProvider.Key, aesCryptoServiceProvider.IV);
 
                 using (MemoryStream ms = new MemoryStream())
                 {
@@ -68,15 +68,15 @@ namespace LanteNoDll
             }
 
             string plaintext = null;
-            using (AesCryptoServiceProvider AesCryptoServiceProvider = new AesCryptoServiceProvider())
+            using (AesCryptoServiceProvider aesCryptoServiceProvider = new AesCryptoServiceProvider())
             {
-                AesCryptoServiceProvider.KeySize = Key.Length * 8;
-                AesCryptoServiceProvider.BlockSize = 128;
+                aesCryptoServiceProvider.KeySize = Key.Length * 8;
+                aesCryptoServiceProvider.BlockSize = 128;
 
-                AesCryptoServiceProvider.Key = Key;
-                AesCryptoServiceProvider.IV = IV;
+                aesCryptoServiceProvider.Key = Key;
+                aesCryptoServiceProvider.IV = IV;
 
-                ICryptoTransform decryptor = AesCryptoServiceProvider.CreateDecryptor(AesCryptoServiceProvider.Key, AesCryptoServiceProvider.IV);
+                ICryptoTransform decryptor = aesCryptoServiceProvider.CreateDecryptor(aesCryptoServiceProvider.Key, aesCryptoServiceProvider.IV);
 
                 using (MemoryStream msDecrypt = new MemoryStream(cipherText))
                 {
@@ -115,15 +115,15 @@ namespace LanteNoDll
             Array.Copy(Key, IV, IV.Length);
 
             string plaintext = null;
-            using (AesManaged AesManaged = new AesManaged())
+            using (AesManaged aesManaged = new AesManaged())
             {
-                AesManaged.KeySize = Key.Length * 8;
-                AesManaged.BlockSize = 128;
+                aesManaged.KeySize = Key.Length * 8;
+                aesManaged.BlockSize = 128;
 
-                AesManaged.Key = Key;
-                AesManaged.IV = IV;
+                aesManaged.Key = Key;
+                aesManaged.IV = IV;
 
-                ICryptoTransform decryptor = AesManaged.CreateDecryptor(AesManaged.Key, AesManaged.IV);
+                ICryptoTransform decryptor = aesManaged.CreateDecryptor(aesManaged.Key, aesManaged.IV);
 
                 using (MemoryStream msDecrypt = new MemoryStream(cipherText))
                 {
@@ -157,15 +157,15 @@ namespace LanteNoDll
 
             byte[] result;
 
-            using (AesManaged AesManaged = new AesManaged())
+            using (AesManaged aesManaged = new AesManaged())
             {
-                AesManaged.KeySize = Key.Length * 8;
-                AesManaged.BlockSize = 128;
+                aesManaged.KeySize = Key.Length * 8;
+                aesManaged.BlockSize = 128;
 
-                AesManaged.Key = Key;
-                AesManaged.IV = IV;
+                aesManaged.Key = Key;
+                aesManaged.IV = IV;
 
-                ICryptoTransform encryptor = AesManaged.CreateEncryptor(AesManaged.Key, AesManaged.IV);
+                ICryptoTransform encryptor = aesManaged.CreateEncryptor(aesManaged.Key, aesManaged.IV);
 
                 using (MemoryStream ms = new MemoryStream())
                 {
@@ -201,15 +201,15 @@ namespace LanteNoDll
 
             byte[] result;
 
-            using (RijndaelManaged RijndaelManaged = new RijndaelManaged())
+            using (RijndaelManaged rijndaelManaged = new RijndaelManaged())
             {
-                RijndaelManaged.KeySize = Key.Length * 8;
-                RijndaelManaged.BlockSize = 128;
+                rijndaelManaged.KeySize = Key.Length * 8;
+                rijndaelManaged.BlockSize = 128;
 
-                RijndaelManaged.Key = Key;
-                RijndaelManaged.IV = IV;
+                rijndaelManaged.Key = Key;
+                rijndaelManaged.IV = IV;
 
-                ICryptoTransform encryptor = RijndaelManaged.CreateEncryptor(RijndaelManaged.Key, RijndaelManaged.IV);
+                ICryptoTransform encryptor = rijndaelManaged.CreateEncryptor(rijndaelManaged.Key, rijndaelManaged.IV);
 
                 using (MemoryStream ms = new MemoryStream())
                 {
@@ -244,15 +244,15 @@ namespace LanteNoDll
             }
 
             string plaintext = null;
-            using (RijndaelManaged RijndaelManaged = new RijndaelManaged())
+            using (RijndaelManaged rijndaelManaged = new RijndaelManaged())
             {
-                RijndaelManaged.KeySize = Key.Length * 8;
-                RijndaelManaged.BlockSize = 128;
+                rijndaelManaged.KeySize = Key.Length * 8;
+                rijndaelManaged.BlockSize = 128;
 
-                RijndaelManaged.Key = Key;
-                RijndaelManaged.IV = IV;
+                rijndaelManaged.Key = Key;
+                rijndaelManaged.IV = IV;
 
-                ICryptoTransform decryptor = RijndaelManaged.CreateDecryptor(RijndaelManaged.Key, RijndaelManaged.IV);
+                ICryptoTransform decryptor = rijndaelManaged.CreateDecryptor(rijndaelManaged.Key, rijndaelManaged.IV);
 
                 using (MemoryStream msDecrypt = new MemoryStream(cipherText))
                 {
