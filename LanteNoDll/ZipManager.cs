@@ -15,10 +15,10 @@ namespace LanteNoDll
             }
 
             IFormatter formatter = new System.Runtime.Serialization.Formatters.Binary.BinaryFormatter();
-            using (MemoryStream streamIn = new MemoryStream())
+            using (MemoryStream streamOut = new MemoryStream())
             {
-                formatter.Serialize(streamIn, obj);
-                return Convert.ToBase64String(streamIn.ToArray());
+                formatter.Serialize(streamOut, obj);
+                return Convert.ToBase64String(streamOut.ToArray());
             }
         }
 
