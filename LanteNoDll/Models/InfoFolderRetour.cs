@@ -22,9 +22,9 @@ namespace LanteNoDll.Models
             get { return GetFichierShortFromTypeFichier(TypeFichier); }
         }
 
-        public static string GetFichierShortFromTypeFichier(string TypeFichier)
+        public static string GetFichierShortFromTypeFichier(string typeFichier)
         {
-            switch (TypeFichier)
+            switch (typeFichier)
             {
                 case "TOUS":
                 case "Tous les fichiers":
@@ -43,7 +43,7 @@ namespace LanteNoDll.Models
                     return "LCR_IMP";
 
                 default:
-                    if (TypeFichier.StartsWith("Extraits (relev"))
+                    if (typeFichier.StartsWith("Extraits (relev"))
                     {
                         return "REL";
                     }
