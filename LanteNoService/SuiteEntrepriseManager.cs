@@ -52,7 +52,7 @@ namespace LanteNoService
             // ***** CONFIG FILE SCAN FOR EACH USER
             // *****************************
             Dictionary<int, string> dicoConfigFilesToAnalyze = new Dictionary<int, string>();
-            var exePath = string.Empty;
+            var settingsConfigPath = string.Empty;
 
             // Essai récupération chemin settings.config via fichier CHEMIN_SETTINGS_CONFIG
             try
@@ -60,7 +60,7 @@ namespace LanteNoService
                 string pathCheminSettingsConfig = Path.Combine(baseDir, "CHEMIN_SETTINGS_CONFIG.txt");
                 if (File.Exists(pathCheminSettingsConfig))
                 {
-                    exePath = File.ReadAllText(pathCheminSettingsConfig);
+                    settingsConfigPath = File.ReadAllText(pathCheminSettingsConfig);
                 }
             }
             catch (Exception ee)
@@ -68,26 +68,26 @@ namespace LanteNoService
                 MyLogger.ErrorService("ERROR_GETTING_CHEMIN_SETTINGS_CONFIG > " + ee.Message + " " + ee.StackTrace);
             }
 
-            bool isExePath = false;
-            if (!string.IsNullOrEmpty(exePath) && File.Exists(exePath))
+            bool settingsConfigFound = false;
+            if (!string.IsNullOrEmpty(settingsConfigPath) && File.Exists(settingsConfigPath))
             {
-                isExePath = true;
-                MyLogger.InfoService("CHEMIN_SETTINGS_CONFIG=" + exePath);
+                settingsConfigFound = true;
+                MyLogger.InfoService("CHEMIN_SETTINGS_CONFIG=" + settingsConfigPath);
             }
-            else if (!string.IsNullOrEmpty(exePath) && !File.Exists(exePath))
+            else if (!string.IsNullOrEmpty(settingsConfigPath) && !File.Exists(settingsConfigPath))
             {
-                MyLogger.InfoService("CHEMIN_SETTINGS_CONFIG=" + exePath + " mais fichier non trouvé ou inaccessible");
+                MyLogger.InfoService("CHEMIN_SETTINGS_CONFIG=" + settingsConfigPath + " mais fichier non trouvé ou inaccessible");
             }
             else
             {
                 MyLogger.InfoService("CHEMIN_SETTINGS_CONFIG non renseigné");
             }
 
-            if (isExePath)
+            if (settingsConfigFound)
             {
-                MyLogger.InfoService("CHEMIN_SETTINGS_CONFIG=" + exePath + " => Ajout au dictionnaire");
+                MyLogger.InfoService("CHEMIN_SETTINGS_CONFIG=" + settingsConfigPath + " => Ajout au dictionnaire");
                 // Ajout du fichier trouvé en faisant référence au fichier CHEMIN_SETTINGS_CONFIG.txt si non vide et accessible
-                dicoConfigFilesToAnalyze.Add(1, exePath);
+                dicoConfigFilesToAnalyze.Add(1, settingsConfigPath);
             }
             else
             {
@@ -96,11 +96,11 @@ namespace LanteNoService
                 // Si non, parcours des dossiers des users windows pour retrouver le fichier settings.config
                 List<string> users = new List<string>();
                 ManagementObjectSearcher query = new ManagementObjectSearcher(new SelectQuery("Win32_UserProfile"));
-                foreach (ManagementObject envVar in query.Get())
+                foreach (ManagementObject userProfile in query.Get())
                 {
                     try
                     {
-                        string username = new SecurityIdentifier(envVar["SID"].ToString()).Translate(typeof(NTAccount)).ToString();
+                        string username = new SecurityIdentifier(userProfile["SID"].ToString()).Translate(typeof(NTAccount)).ToString();
                         users.Add(username);
                     }
                     catch (Exception) { }
@@ -110,7 +110,7 @@ namespace LanteNoService
                 foreach (string drive in Environment.GetLogicalDrives())
                 {
                     string pathFind = string.Empty;
-                    string pathAppData2 = string.Empty;
+                    string pathAppData = string.Empty;
                     var driveLetter = drive.Split(':')[0];
                     foreach (string username in users)
                     {
@@ -119,7 +119,7 @@ namespace LanteNoService
                             string[] splits = username.Split('\\');
                             string computerName = splits[0];
                             string userDir = splits[1];
-                            pathAppData2 = string.Format(@"{0}:\Users\{1}\AppData\Local", driveLetter, userDir);
+                            pathAppData = string.Format(@"{0}:\Users\{1}\AppData\Local", driveLetter, userDir);
                             pathFind = string.Format(@"{0}:\Users\{1}\AppData\Local", driveLetter, userDir + '.' + computerName);
                             if (Directory.Exists(pathFind))
                             {
@@ -133,16 +133,16 @@ namespace LanteNoService
                                     MyLogger.WarningService("WRN_00_KEY_ALREADY_EXISTS [pathAppData:" + pathFind + "] pour [username:" + userDir + "] [existingUsername:" + existingUsername + "]");
                                 }
                             }
-                            else if (Directory.Exists(pathAppData2))
+                            else if (Directory.Exists(pathAppData))
                             {
-                                if (!dicoPathAppData.ContainsKey(pathAppData2))
+                                if (!dicoPathAppData.ContainsKey(pathAppData))
                                 {
-                                    dicoPathAppData.Add(pathAppData2, userDir);
+                                    dicoPathAppData.Add(pathAppData, userDir);
                                 }
                                 else
                                 {
-                                    var existingUsername = dicoPathAppData[pathAppData2];
-                                    MyLogger.WarningService("WRN_01_KEY_ALREADY_EXISTS [pathAppData:" + pathAppData2 + "] pour [username:" + userDir + "] [existingUsername:" + existingUsername + "]");
+                                    var existingUsername = dicoPathAppData[pathAppData];
+                                    MyLogger.WarningService("WRN_01_KEY_ALREADY_EXISTS [pathAppData:" + pathAppData + "] pour [username:" + userDir + "] [existingUsername:" + existingUsername + "]");
                                 }
                             }
                         }
@@ -171,11 +171,11 @@ namespace LanteNoService
                     MyLogger.InfoService(string.Format("{0} fichiers de configuration trouvés", dicoConfigFilesToAnalyze.Count));
                     foreach (KeyValuePair<int, string> pair in dicoConfigFilesToAnalyze)
                     {
-                        string idx2 = string.Format("[{0}/{1}] ", pair.Key, dicoConfigFilesToAnalyze.Count);
+                        string idx = string.Format("[{0}/{1}] ", pair.Key, dicoConfigFilesToAnalyze.Count);
                         if (dicoConfigFilesToAnalyze.Count == 1)
-                            idx2 = string.Format("[{0}] ", pair.Key);
+                            idx = string.Format("[{0}] ", pair.Key);
 
-                        MyLogger.InfoService(idx2 + dicoConfigFilesToAnalyze[pair.Key]);
+                        MyLogger.InfoService(idx + dicoConfigFilesToAnalyze[pair.Key]);
                     }
                     MyLogger.InfoService("===================================");
                     MyLogger.InfoService("");
