@@ -625,21 +625,21 @@ namespace LanteNoService
                 //Copie des fichiers à traiter dans le dossier temporaire
                 #region COPIE FICHIERS A ENVOYER
 
-                foreach (InfoFolder folderRetour in infos)
+                foreach (InfoFolder folder in infos)
                 {
                     MyLogger.InfoService(
                         p +
-                        $"Parcours [Name:{folderRetour.Name}] " +
-                        $"[Path:{folderRetour.Path}] " +
-                        $"[Pattern:{folderRetour.Pattern}] " +
-                        $"[Files Found:{folderRetour.NbFiles}]"
+                        $"Parcours [Name:{folder.Name}] " +
+                        $"[Path:{folder.Path}] " +
+                        $"[Pattern:{folder.Pattern}] " +
+                        $"[Files Found:{folder.NbFiles}]"
                     );
 
-                    var listFilesInFolderRetour = GlobalSettings.GetFilesFromDirectory(folderRetour);
+                    var listFilesInFolder = GlobalSettings.GetFilesFromDirectory(folder);
 
-                    MyLogger.DebugService(string.Format("{0}{1} files found in {2}...", p, listFilesInFolderRetour.Count, folderRetour.Path));
+                    MyLogger.DebugService(string.Format("{0}{1} files found in {2}...", p, listFilesInFolder.Count, folder.Path));
 
-                    foreach (var fileToCopy in listFilesInFolderRetour)
+                    foreach (var fileToCopy in listFilesInFolder)
                     {
                         MyLogger.DebugService(p + "Traitement " + fileToCopy);
 
@@ -1173,14 +1173,14 @@ namespace LanteNoService
             var lstFilesCopiedIntoTempFolder = new List<string>();
             int totalSizeBytes = 0;
             int limit10Mo = 10485760;
-            foreach (var folderRetour in infos)
+            foreach (var folder in infos)
             {
-                MyLogger.InfoService($"{p}Parcours [Name:{folderRetour.Name}] [Path:{folderRetour.Path}] [Pattern:{folderRetour.Pattern}] [Files Found:{folderRetour.NbFiles}]");
+                MyLogger.InfoService($"{p}Parcours [Name:{folder.Name}] [Path:{folder.Path}] [Pattern:{folder.Pattern}] [Files Found:{folder.NbFiles}]");
 
-                var listFilesFromPathFolderRetour = GlobalSettings.GetFilesFromDirectory(folderRetour);
+                var listFilesFromPathFolder = GlobalSettings.GetFilesFromDirectory(folder);
 
                 List<string> listFilesInFolderAccordingLimitSize = new List<string>();
-                foreach (var file in listFilesFromPathFolderRetour)
+                foreach (var file in listFilesFromPathFolder)
                 {
                     var info = new FileInfo(file);
                     long fileSizeInBytes = info.Length;
@@ -1197,7 +1197,7 @@ namespace LanteNoService
                     totalSizeBytes += (int)fileSizeInBytes;
                 }
 
-                MyLogger.DebugService($"{p}{listFilesInFolderAccordingLimitSize.Count} files (total max 10Mo) found in {folderRetour.Path}...");
+                MyLogger.DebugService($"{p}{listFilesInFolderAccordingLimitSize.Count} files (total max 10Mo) found in {folder.Path}...");
 
                 foreach (var fileToCopy in listFilesInFolderAccordingLimitSize)
                 {
