@@ -1522,8 +1522,7 @@ namespace LanteNoService
                 Directory.CreateDirectory(newPath);
             }
 
-            var returned = Path.Combine(dirName, nameFolder, fileName);
-            return returned;
+            return Path.Combine(dirName, nameFolder, fileName);
         }
 
         private static string AddDateTimeToFilenameWithPath(string fullFilePath)
@@ -1532,8 +1531,7 @@ namespace LanteNoService
             string fileName = Path.GetFileNameWithoutExtension(fullFilePath);
             var fileNameExt = Path.GetExtension(fullFilePath);
 
-            var returned = Path.Combine(dirName, $"{fileName}_{DateTime.Now:yyyy-MM-dd_HH-mm-ss}{fileNameExt}");
-            return returned;
+            return Path.Combine(dirName, $"{fileName}_{DateTime.Now:yyyy-MM-dd_HH-mm-ss}{fileNameExt}");
         }
 
         #endregion UploadFactureFournisseur
