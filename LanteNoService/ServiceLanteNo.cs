@@ -49,31 +49,31 @@ namespace LanteNoService
                 LanteNoLogger.MyLogger.InfoService("STARTED");
                 myEventLog.WriteEntry("Starting service", EventLogEntryType.Information, eventId++);
 
-                string maintenanceFile = Path.Combine(_baseDir, @"LanteNoService.config");
+                string configFile = Path.Combine(_baseDir, @"LanteNoService.config");
                 int minutes = 60;
 
-                if (File.Exists(maintenanceFile))
+                if (File.Exists(configFile))
                 {
                     LanteNoLogger.MyLogger.InfoService("Config file found.");
                     LanteNoLogger.MyLogger.InfoService("Reading config file...");
 
                     // Lines containing "//" anywhere are skipped, and of several INTERVAL= lines
                     // the last one wins.
-                    string[] maintenanceLines = File.ReadAllLines(maintenanceFile);
-                    for (int k = 0; k < maintenanceLines.Length; k++)
+                    string[] configLines = File.ReadAllLines(configFile);
+                    for (int k = 0; k < configLines.Length; k++)
                     {
-                        string maintenanceLine = maintenanceLines[k];
-                        if (maintenanceLine.Length > 0)
+                        string configLine = configLines[k];
+                        if (configLine.Length > 0)
                         {
                             // lignes non commentées
-                            if (!maintenanceLine.Contains("//"))
+                            if (!configLine.Contains("//"))
                             {
-                                if (maintenanceLine.ToUpper().Contains("INTERVAL="))
+                                if (configLine.ToUpper().Contains("INTERVAL="))
                                 {
                                     // The text after the first '=' must parse as an integer;
                                     // otherwise minutes falls back to 60. Zero or negative values
                                     // are not rejected here.
-                                    if (!Int32.TryParse(maintenanceLine.Split('=')[1], out minutes))
+                                    if (!Int32.TryParse(configLine.Split('=')[1], out minutes))
                                     {
                                         minutes = 60;
                                     }
@@ -88,15 +88,15 @@ namespace LanteNoService
                     LanteNoLogger.MyLogger.InfoService("Any config file found.");
                 }
 
-                System.Timers.Timer timer1 = new System.Timers.Timer();
+                System.Timers.Timer timer = new System.Timers.Timer();
                 // Minutes to milliseconds: INTERVAL=15 gives 900000. Values above about 35791
                 // overflow int, and a non-positive result makes the Interval setter throw, so the
                 // sync below is then skipped.
-                timer1.Interval = 60000 * minutes;
+                timer.Interval = 60000 * minutes;
                 // The timer is held only by a local variable, and each tick runs on a thread-pool
                 // thread, so a sync longer than the interval can overlap the next one.
-                timer1.Elapsed += new ElapsedEventHandler(this.OnTimer);
-                timer1.Start();
+                timer.Elapsed += new ElapsedEventHandler(this.OnTimer);
+                timer.Start();
 
                 // The first sync runs inside OnStart, so the service reports as started only after
                 // this call returns.
