@@ -870,24 +870,24 @@ namespace LanteNoService
                     #region Déplacement fichiers dans FolderAfterUpload ou Effacer le fichier
                     foreach (var fileToZip in filesToZip)
                     {
-                        var fileDansFolderWithBase64Name = fileToZip;
+                        var fichierSource = fileToZip;
                         if (dicoFichiersZippesFichiersSource.ContainsKey(fileToZip))
                         {
-                            fileDansFolderWithBase64Name = dicoFichiersZippesFichiersSource[fileToZip];
+                            fichierSource = dicoFichiersZippesFichiersSource[fileToZip];
                         }
 
-                        if (File.Exists(fileDansFolderWithBase64Name))
+                        if (File.Exists(fichierSource))
                         {
                             try
                             {
-                                var fileName = Path.GetFileName(fileDansFolderWithBase64Name).ToUpper();
+                                var fileName = Path.GetFileName(fichierSource).ToUpper();
                                 string dest;
 
                                 if (lstFilesInErreur.Contains(fileName)) // FILE in ERROR
                                 {
-                                    dest = fileDansFolderWithBase64Name + "." + DateTime.Now.ToString("yyyy-MM-dd-HH-mm-ss") + ".ERR";
+                                    dest = fichierSource + "." + DateTime.Now.ToString("yyyy-MM-dd-HH-mm-ss") + ".ERR";
 
-                                    MyLogger.InfoService(p + "Fichier " + fileDansFolderWithBase64Name + " dans la liste des fichiers remontés en erreur: renommage en .ERR ...");
+                                    MyLogger.InfoService(p + "Fichier " + fichierSource + " dans la liste des fichiers remontés en erreur: renommage en .ERR ...");
                                     if (File.Exists(dest))
                                     {
                                         MyLogger.InfoService(p + "File " + dest + " already existed. Deleting...");
@@ -895,34 +895,34 @@ namespace LanteNoService
                                         MyLogger.InfoService(p + "Old " + dest + " deleted");
                                     }
 
-                                    File.Move(fileDansFolderWithBase64Name, dest);
-                                    MyLogger.InfoService(p + "File " + fileDansFolderWithBase64Name + " renommé en " + dest);
+                                    File.Move(fichierSource, dest);
+                                    MyLogger.InfoService(p + "File " + fichierSource + " renommé en " + dest);
 
                                     continue;
                                 }
 
                                 dest = "";
-                                MyLogger.InfoService(p + "File " + fileDansFolderWithBase64Name + " action after upload: " + actionAfterUpload + "...");
+                                MyLogger.InfoService(p + "File " + fichierSource + " action after upload: " + actionAfterUpload + "...");
                                 switch (actionAfterUpload.ToUpper())
                                 {
                                     case "DELETE":
-                                        File.Delete(fileDansFolderWithBase64Name);
-                                        MyLogger.InfoService(p + "File " + fileDansFolderWithBase64Name + " deleted");
+                                        File.Delete(fichierSource);
+                                        MyLogger.InfoService(p + "File " + fichierSource + " deleted");
                                         break;
                                     case "BAK":
                                     case "DATEBAK":
-                                        dest = fileDansFolderWithBase64Name + "." + DateTime.Now.ToString("yyyy-MM-dd-HH-mm-ss") + ".bak";
+                                        dest = fichierSource + "." + DateTime.Now.ToString("yyyy-MM-dd-HH-mm-ss") + ".bak";
                                         if (File.Exists(dest))
                                         {
                                             MyLogger.InfoService(p + "File " + dest + " already existed. Deleting...");
                                             File.Delete(dest);
                                             MyLogger.InfoService(p + "Old " + dest + " deleted");
                                         }
-                                        File.Move(fileDansFolderWithBase64Name, dest);
+                                        File.Move(fichierSource, dest);
                                         MyLogger.InfoService(p + "File " + dest + " renamed");
                                         break;
                                     case "MOVE":
-                                        var nomFichierBak = fileDansFolderWithBase64Name + "." + DateTime.Now.ToString("yyyy-MM-dd-HH-mm-ss") + ".bak";
+                                        var nomFichierBak = fichierSource + "." + DateTime.Now.ToString("yyyy-MM-dd-HH-mm-ss") + ".bak";
                                         dest = Path.Combine(GlobalSettings.folderAfterUpload, Path.GetFileName(nomFichierBak));
                                         if (File.Exists(dest))
                                         {
@@ -931,10 +931,10 @@ namespace LanteNoService
                                             MyLogger.InfoService(p + "Old " + dest + " deleted");
                                         }
 
-                                        File.Move(fileDansFolderWithBase64Name, dest);
+                                        File.Move(fichierSource, dest);
                                         MyLogger.InfoService(p + "File " + dest + " moved after upload");
-                                        File.Delete(fileDansFolderWithBase64Name);
-                                        MyLogger.InfoService(p + "File " + fileDansFolderWithBase64Name + " deleted after upload");
+                                        File.Delete(fichierSource);
+                                        MyLogger.InfoService(p + "File " + fichierSource + " deleted after upload");
                                         break;
                                     default:
                                         break;
@@ -1411,21 +1411,21 @@ namespace LanteNoService
                     #region Déplacement fichiers dans FolderAfterUpload ou Effacer le fichier
                     foreach (var fileToZip in filesToZip)
                     {
-                        var fileDansFolderWithBase64Name = fileToZip;
+                        var fichierSource = fileToZip;
                         if (dicoFichiersZippesFichiersSource.ContainsKey(fileToZip))
                         {
-                            fileDansFolderWithBase64Name = dicoFichiersZippesFichiersSource[fileToZip];
+                            fichierSource = dicoFichiersZippesFichiersSource[fileToZip];
                         }
 
-                        if (File.Exists(fileDansFolderWithBase64Name))
+                        if (File.Exists(fichierSource))
                         {
                             try
                             {
-                                var fileName = Path.GetFileName(fileDansFolderWithBase64Name).ToUpper();
+                                var fileName = Path.GetFileName(fichierSource).ToUpper();
 
                                 if (lstFilesInError.Contains(fileName)) // FILE in ERROR
                                 {
-                                    var filePathError = fileDansFolderWithBase64Name;
+                                    var filePathError = fichierSource;
                                     if (actionAfterUpload.ToUpper() == "MOVE")
                                     {
                                         if (!Directory.Exists(folderAfterUpload))
@@ -1440,37 +1440,37 @@ namespace LanteNoService
                                         MyLogger.WarningService(p + "File " + filePathError + " already existed. Adding DateTime...");
                                         filePathError = AddDateTimeToFilenameWithPath(filePathError);
                                     }
-                                    File.Move(fileDansFolderWithBase64Name, filePathError);
+                                    File.Move(fichierSource, filePathError);
                                     MyLogger.InfoService(p + "File " + filePathError + " moved after upload");
-                                    File.Delete(fileDansFolderWithBase64Name);
-                                    MyLogger.InfoService(p + "File " + fileDansFolderWithBase64Name + " deleted after upload");
+                                    File.Delete(fichierSource);
+                                    MyLogger.InfoService(p + "File " + fichierSource + " deleted after upload");
                                     continue;
                                 }
 
 
                                 var filePathDone = "";
-                                MyLogger.InfoService(p + "File " + fileDansFolderWithBase64Name + " action after upload: " + actionAfterUpload + "...");
+                                MyLogger.InfoService(p + "File " + fichierSource + " action after upload: " + actionAfterUpload + "...");
                                 switch (actionAfterUpload.ToUpper())
                                 {
                                     case "DELETE":
-                                        File.Delete(fileDansFolderWithBase64Name);
-                                        MyLogger.InfoService(p + "File " + fileDansFolderWithBase64Name + " deleted");
+                                        File.Delete(fichierSource);
+                                        MyLogger.InfoService(p + "File " + fichierSource + " deleted");
                                         break;
                                     case "DIRDONE":
-                                        filePathDone = GetPathToFactureProcessed(fileDansFolderWithBase64Name, true);
+                                        filePathDone = GetPathToFactureProcessed(fichierSource, true);
                                         if (File.Exists(filePathDone))
                                         {
                                             MyLogger.WarningService(p + "File " + filePathDone + " already existed. Adding DateTime...");
                                             filePathDone = AddDateTimeToFilenameWithPath(filePathDone);
                                         }
-                                        File.Move(fileDansFolderWithBase64Name, filePathDone);
+                                        File.Move(fichierSource, filePathDone);
                                         MyLogger.InfoService(p + "File " + filePathDone + " moved after upload");
-                                        File.Delete(fileDansFolderWithBase64Name);
-                                        MyLogger.InfoService(p + "File " + fileDansFolderWithBase64Name + " deleted after upload");
+                                        File.Delete(fichierSource);
+                                        MyLogger.InfoService(p + "File " + fichierSource + " deleted after upload");
 
                                         break;
                                     case "MOVE":
-                                        var pathToMove = System.IO.Path.Combine(folderAfterUpload, Path.GetFileName(fileDansFolderWithBase64Name));
+                                        var pathToMove = System.IO.Path.Combine(folderAfterUpload, Path.GetFileName(fichierSource));
                                         if (!Directory.Exists(folderAfterUpload))
                                         {
                                             Directory.CreateDirectory(folderAfterUpload);
@@ -1480,10 +1480,10 @@ namespace LanteNoService
                                             MyLogger.WarningService(p + "File " + pathToMove + " already existed. Adding DateTime...");
                                             pathToMove = AddDateTimeToFilenameWithPath(pathToMove);
                                         }
-                                        File.Move(fileDansFolderWithBase64Name, pathToMove);
+                                        File.Move(fichierSource, pathToMove);
                                         MyLogger.InfoService(p + "File " + pathToMove + " moved after upload");
-                                        File.Delete(fileDansFolderWithBase64Name);
-                                        MyLogger.InfoService(p + "File " + fileDansFolderWithBase64Name + " deleted after upload");
+                                        File.Delete(fichierSource);
+                                        MyLogger.InfoService(p + "File " + fichierSource + " deleted after upload");
                                         break;
                                     default:
                                         break;
