@@ -154,9 +154,9 @@ namespace LanteNoService
                 }
 
                 int idxSettingsConfig = 1;
-                foreach (KeyValuePair<string, string> dico in dicoPathAppData)
+                foreach (KeyValuePair<string, string> pair in dicoPathAppData)
                 {
-                    var configfileTmp = Path.Combine(dico.Key, "LanteNo", "settings.config");
+                    var configfileTmp = Path.Combine(pair.Key, "LanteNo", "settings.config");
                     if (File.Exists(configfileTmp))
                     {
                         dicoConfigFilesToAnalyze.Add(idxSettingsConfig, configfileTmp);
