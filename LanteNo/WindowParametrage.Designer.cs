@@ -80,8 +80,8 @@ namespace LanteNo
         {
             this.components = new System.ComponentModel.Container();
             this.tabControl1 = new System.Windows.Forms.TabControl();
-            this.button2 = new System.Windows.Forms.Button();
-            this.button3 = new System.Windows.Forms.Button();
+            this.buttonEnregistrer = new System.Windows.Forms.Button();
+            this.buttonAnnuler = new System.Windows.Forms.Button();
             this.tabPage1 = new System.Windows.Forms.TabPage();
             this.tabPage2 = new System.Windows.Forms.TabPage();
             this.tabPage3 = new System.Windows.Forms.TabPage();
@@ -91,7 +91,7 @@ namespace LanteNo
             this.tabPage9 = new System.Windows.Forms.TabPage();
             this.groupBox2 = new System.Windows.Forms.GroupBox();
             this.textBoxFolderToAdd = new System.Windows.Forms.TextBox();
-            this.button1 = new System.Windows.Forms.Button();
+            this.buttonSelectFolderToAdd = new System.Windows.Forms.Button();
             this.buttonAddFolder = new System.Windows.Forms.Button();
             this.dataGridViewFolder = new System.Windows.Forms.DataGridView();
             this.groupBox1 = new System.Windows.Forms.GroupBox();
@@ -124,7 +124,7 @@ namespace LanteNo
             this.textBoxScriptPath = new System.Windows.Forms.TextBox();
             this.buttonSelectScript = new System.Windows.Forms.Button();
             this.cbLancePostTeletrans = new System.Windows.Forms.CheckBox();
-            this.button4 = new System.Windows.Forms.Button();
+            this.buttonParametrerScriptPostTeletran = new System.Windows.Forms.Button();
             this.label15 = new System.Windows.Forms.Label();
             this.labelVideoDemo = new System.Windows.Forms.Label();
             this.label14 = new System.Windows.Forms.Label();
@@ -188,7 +188,7 @@ namespace LanteNo
             this.btn_FacFourn_ParcourirDeplace = new System.Windows.Forms.Button();
             this.groupBox11 = new System.Windows.Forms.GroupBox();
             this.label20 = new System.Windows.Forms.Label();
-            this.comboBox1 = new System.Windows.Forms.ComboBox();
+            this.comboBoxPeriodicite_FacFourn = new System.Windows.Forms.ComboBox();
             this.cbLundi_FacFourn = new System.Windows.Forms.CheckBox();
             this.cbMardi_FacFourn = new System.Windows.Forms.CheckBox();
             this.cbMercredi_FacFourn = new System.Windows.Forms.CheckBox();
@@ -218,7 +218,7 @@ namespace LanteNo
             this.btn_FacClient_ParcourirDeplace = new System.Windows.Forms.Button();
             this.groupBox12 = new System.Windows.Forms.GroupBox();
             this.label21 = new System.Windows.Forms.Label();
-            this.comboBox2 = new System.Windows.Forms.ComboBox();
+            this.comboBoxPeriodicite_FacClient = new System.Windows.Forms.ComboBox();
             this.cbLundi_FacClient = new System.Windows.Forms.CheckBox();
             this.cbMardi_FacClient = new System.Windows.Forms.CheckBox();
             this.cbMercredi_FacClient = new System.Windows.Forms.CheckBox();
@@ -228,7 +228,7 @@ namespace LanteNo
             this.cbDimanche_FacClient = new System.Windows.Forms.CheckBox();
             this.label18 = new System.Windows.Forms.Label();
             this.dtPicker_Tache_FacClient = new System.Windows.Forms.DateTimePicker();
-            this.button7 = new System.Windows.Forms.Button();
+            this.buttonInstallTaskFacClient = new System.Windows.Forms.Button();
             this.btnShowTask_FacClient = new System.Windows.Forms.Button();
             this.panel1 = new System.Windows.Forms.Panel();
             this.pictureBox5 = new System.Windows.Forms.PictureBox();
@@ -240,7 +240,7 @@ namespace LanteNo
             this.rbFichierConf_Public = new System.Windows.Forms.RadioButton();
             this.label5 = new System.Windows.Forms.Label();
             this.txtCheminConfigFile = new System.Windows.Forms.TextBox();
-            this.button5 = new System.Windows.Forms.Button();
+            this.buttonOuvrirConfigFile = new System.Windows.Forms.Button();
             this.tabPage8 = new System.Windows.Forms.TabPage();
             this.toolTipPattern = new System.Windows.Forms.ToolTip(this.components);
             this.toolTipExtension = new System.Windows.Forms.ToolTip(this.components);
@@ -304,25 +304,25 @@ namespace LanteNo
             this.tabControl1.TabIndex = 0;
             this.tabControl1.SelectedIndexChanged += new System.EventHandler(this.tabControl1_SelectedIndexChanged);
             // 
-            // button2
+            // buttonEnregistrer
             // 
-            this.button2.Location = new System.Drawing.Point(602, 541);
-            this.button2.Name = "button2";
-            this.button2.Size = new System.Drawing.Size(90, 25);
-            this.button2.TabIndex = 1;
-            this.button2.Text = "Enregistrer";
-            this.button2.UseVisualStyleBackColor = true;
-            this.button2.Click += new System.EventHandler(this.EnregisterParametrage);
+            this.buttonEnregistrer.Location = new System.Drawing.Point(602, 541);
+            this.buttonEnregistrer.Name = "buttonEnregistrer";
+            this.buttonEnregistrer.Size = new System.Drawing.Size(90, 25);
+            this.buttonEnregistrer.TabIndex = 1;
+            this.buttonEnregistrer.Text = "Enregistrer";
+            this.buttonEnregistrer.UseVisualStyleBackColor = true;
+            this.buttonEnregistrer.Click += new System.EventHandler(this.EnregisterParametrage);
             // 
-            // button3
+            // buttonAnnuler
             // 
-            this.button3.Location = new System.Drawing.Point(698, 541);
-            this.button3.Name = "button3";
-            this.button3.Size = new System.Drawing.Size(90, 25);
-            this.button3.TabIndex = 2;
-            this.button3.Text = "Annuler";
-            this.button3.UseVisualStyleBackColor = true;
-            this.button3.Click += new System.EventHandler(this.ClearAndClose);
+            this.buttonAnnuler.Location = new System.Drawing.Point(698, 541);
+            this.buttonAnnuler.Name = "buttonAnnuler";
+            this.buttonAnnuler.Size = new System.Drawing.Size(90, 25);
+            this.buttonAnnuler.TabIndex = 2;
+            this.buttonAnnuler.Text = "Annuler";
+            this.buttonAnnuler.UseVisualStyleBackColor = true;
+            this.buttonAnnuler.Click += new System.EventHandler(this.ClearAndClose);
             // 
             // tabPage1
             // 
@@ -409,7 +409,7 @@ namespace LanteNo
             // 
             this.groupBox2.Controls.Add(this.dataGridViewFolder);
             this.groupBox2.Controls.Add(this.buttonAddFolder);
-            this.groupBox2.Controls.Add(this.button1);
+            this.groupBox2.Controls.Add(this.buttonSelectFolderToAdd);
             this.groupBox2.Controls.Add(this.textBoxFolderToAdd);
             this.groupBox2.Location = new System.Drawing.Point(6, 6);
             this.groupBox2.Name = "groupBox2";
@@ -426,15 +426,15 @@ namespace LanteNo
             this.textBoxFolderToAdd.Enter += new System.EventHandler(this.RemoveText);
             this.textBoxFolderToAdd.Leave += new System.EventHandler(this.AddText);
             // 
-            // button1
+            // buttonSelectFolderToAdd
             // 
-            this.button1.Location = new System.Drawing.Point(541, 23);
-            this.button1.Name = "button1";
-            this.button1.Size = new System.Drawing.Size(95, 23);
-            this.button1.TabIndex = 1;
-            this.button1.Text = "Parcourir...";
-            this.button1.UseVisualStyleBackColor = true;
-            this.button1.Click += new System.EventHandler(this.SelectFolderToAdd);
+            this.buttonSelectFolderToAdd.Location = new System.Drawing.Point(541, 23);
+            this.buttonSelectFolderToAdd.Name = "buttonSelectFolderToAdd";
+            this.buttonSelectFolderToAdd.Size = new System.Drawing.Size(95, 23);
+            this.buttonSelectFolderToAdd.TabIndex = 1;
+            this.buttonSelectFolderToAdd.Text = "Parcourir...";
+            this.buttonSelectFolderToAdd.UseVisualStyleBackColor = true;
+            this.buttonSelectFolderToAdd.Click += new System.EventHandler(this.SelectFolderToAdd);
             // 
             // buttonAddFolder
             // 
@@ -728,7 +728,7 @@ namespace LanteNo
             // 
             this.groupBox8.Controls.Add(this.labelVideoDemo);
             this.groupBox8.Controls.Add(this.label15);
-            this.groupBox8.Controls.Add(this.button4);
+            this.groupBox8.Controls.Add(this.buttonParametrerScriptPostTeletran);
             this.groupBox8.Controls.Add(this.cbLancePostTeletrans);
             this.groupBox8.Controls.Add(this.buttonSelectScript);
             this.groupBox8.Controls.Add(this.textBoxScriptPath);
@@ -776,15 +776,15 @@ namespace LanteNo
             this.cbLancePostTeletrans.UseVisualStyleBackColor = true;
             this.cbLancePostTeletrans.CheckedChanged += new System.EventHandler(this.cbLancePostTeletrans_CheckedChanged);
             // 
-            // button4
+            // buttonParametrerScriptPostTeletran
             // 
-            this.button4.Location = new System.Drawing.Point(35, 110);
-            this.button4.Name = "button4";
-            this.button4.Size = new System.Drawing.Size(200, 23);
-            this.button4.TabIndex = 4;
-            this.button4.Text = "Paramétrer ScriptPostTeletran";
-            this.button4.UseVisualStyleBackColor = true;
-            this.button4.Click += new System.EventHandler(this.executeScriptPostTeletran);
+            this.buttonParametrerScriptPostTeletran.Location = new System.Drawing.Point(35, 110);
+            this.buttonParametrerScriptPostTeletran.Name = "buttonParametrerScriptPostTeletran";
+            this.buttonParametrerScriptPostTeletran.Size = new System.Drawing.Size(200, 23);
+            this.buttonParametrerScriptPostTeletran.TabIndex = 4;
+            this.buttonParametrerScriptPostTeletran.Text = "Paramétrer ScriptPostTeletran";
+            this.buttonParametrerScriptPostTeletran.UseVisualStyleBackColor = true;
+            this.buttonParametrerScriptPostTeletran.Click += new System.EventHandler(this.executeScriptPostTeletran);
             // 
             // label15
             // 
@@ -1447,7 +1447,7 @@ namespace LanteNo
             this.groupBox11.Controls.Add(this.cbMercredi_FacFourn);
             this.groupBox11.Controls.Add(this.cbMardi_FacFourn);
             this.groupBox11.Controls.Add(this.cbLundi_FacFourn);
-            this.groupBox11.Controls.Add(this.comboBox1);
+            this.groupBox11.Controls.Add(this.comboBoxPeriodicite_FacFourn);
             this.groupBox11.Controls.Add(this.label20);
             this.groupBox11.Location = new System.Drawing.Point(6, 269);
             this.groupBox11.Name = "groupBox11";
@@ -1464,15 +1464,15 @@ namespace LanteNo
             this.label20.Text = "Périodicité :";
             this.label20.Visible = false;
             // 
-            // comboBox1
+            // comboBoxPeriodicite_FacFourn
             // 
-            this.comboBox1.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
-            this.comboBox1.FormattingEnabled = true;
-            this.comboBox1.Location = new System.Drawing.Point(680, 0);
-            this.comboBox1.Name = "comboBox1";
-            this.comboBox1.Size = new System.Drawing.Size(50, 21);
-            this.comboBox1.TabIndex = 1;
-            this.comboBox1.Visible = false;
+            this.comboBoxPeriodicite_FacFourn.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+            this.comboBoxPeriodicite_FacFourn.FormattingEnabled = true;
+            this.comboBoxPeriodicite_FacFourn.Location = new System.Drawing.Point(680, 0);
+            this.comboBoxPeriodicite_FacFourn.Name = "comboBoxPeriodicite_FacFourn";
+            this.comboBoxPeriodicite_FacFourn.Size = new System.Drawing.Size(50, 21);
+            this.comboBoxPeriodicite_FacFourn.TabIndex = 1;
+            this.comboBoxPeriodicite_FacFourn.Visible = false;
             // 
             // cbLundi_FacFourn
             // 
@@ -1764,7 +1764,7 @@ namespace LanteNo
             // 
             this.groupBox12.Controls.Add(this.panel1);
             this.groupBox12.Controls.Add(this.btnShowTask_FacClient);
-            this.groupBox12.Controls.Add(this.button7);
+            this.groupBox12.Controls.Add(this.buttonInstallTaskFacClient);
             this.groupBox12.Controls.Add(this.dtPicker_Tache_FacClient);
             this.groupBox12.Controls.Add(this.label18);
             this.groupBox12.Controls.Add(this.cbDimanche_FacClient);
@@ -1774,7 +1774,7 @@ namespace LanteNo
             this.groupBox12.Controls.Add(this.cbMercredi_FacClient);
             this.groupBox12.Controls.Add(this.cbMardi_FacClient);
             this.groupBox12.Controls.Add(this.cbLundi_FacClient);
-            this.groupBox12.Controls.Add(this.comboBox2);
+            this.groupBox12.Controls.Add(this.comboBoxPeriodicite_FacClient);
             this.groupBox12.Controls.Add(this.label21);
             this.groupBox12.Location = new System.Drawing.Point(6, 269);
             this.groupBox12.Name = "groupBox12";
@@ -1791,15 +1791,15 @@ namespace LanteNo
             this.label21.Text = "Périodicité :";
             this.label21.Visible = false;
             // 
-            // comboBox2
+            // comboBoxPeriodicite_FacClient
             // 
-            this.comboBox2.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
-            this.comboBox2.FormattingEnabled = true;
-            this.comboBox2.Location = new System.Drawing.Point(680, 0);
-            this.comboBox2.Name = "comboBox2";
-            this.comboBox2.Size = new System.Drawing.Size(50, 21);
-            this.comboBox2.TabIndex = 1;
-            this.comboBox2.Visible = false;
+            this.comboBoxPeriodicite_FacClient.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList;
+            this.comboBoxPeriodicite_FacClient.FormattingEnabled = true;
+            this.comboBoxPeriodicite_FacClient.Location = new System.Drawing.Point(680, 0);
+            this.comboBoxPeriodicite_FacClient.Name = "comboBoxPeriodicite_FacClient";
+            this.comboBoxPeriodicite_FacClient.Size = new System.Drawing.Size(50, 21);
+            this.comboBoxPeriodicite_FacClient.TabIndex = 1;
+            this.comboBoxPeriodicite_FacClient.Visible = false;
             // 
             // cbLundi_FacClient
             // 
@@ -1896,15 +1896,15 @@ namespace LanteNo
             this.dtPicker_Tache_FacClient.Size = new System.Drawing.Size(100, 20);
             this.dtPicker_Tache_FacClient.TabIndex = 10;
             // 
-            // button7
+            // buttonInstallTaskFacClient
             // 
-            this.button7.Location = new System.Drawing.Point(240, 53);
-            this.button7.Name = "button7";
-            this.button7.Size = new System.Drawing.Size(230, 25);
-            this.button7.TabIndex = 11;
-            this.button7.Text = "Créer / mettre à jour la tâche";
-            this.button7.UseVisualStyleBackColor = true;
-            this.button7.Click += new System.EventHandler(this.buttonInstallTaskFacClient_Click);
+            this.buttonInstallTaskFacClient.Location = new System.Drawing.Point(240, 53);
+            this.buttonInstallTaskFacClient.Name = "buttonInstallTaskFacClient";
+            this.buttonInstallTaskFacClient.Size = new System.Drawing.Size(230, 25);
+            this.buttonInstallTaskFacClient.TabIndex = 11;
+            this.buttonInstallTaskFacClient.Text = "Créer / mettre à jour la tâche";
+            this.buttonInstallTaskFacClient.UseVisualStyleBackColor = true;
+            this.buttonInstallTaskFacClient.Click += new System.EventHandler(this.buttonInstallTaskFacClient_Click);
             // 
             // btnShowTask_FacClient
             // 
@@ -1957,7 +1957,7 @@ namespace LanteNo
             // 
             // groupBox9
             // 
-            this.groupBox9.Controls.Add(this.button5);
+            this.groupBox9.Controls.Add(this.buttonOuvrirConfigFile);
             this.groupBox9.Controls.Add(this.txtCheminConfigFile);
             this.groupBox9.Controls.Add(this.label5);
             this.groupBox9.Controls.Add(this.rbFichierConf_Public);
@@ -2015,15 +2015,15 @@ namespace LanteNo
             this.txtCheminConfigFile.Size = new System.Drawing.Size(415, 20);
             this.txtCheminConfigFile.TabIndex = 4;
             // 
-            // button5
+            // buttonOuvrirConfigFile
             // 
-            this.button5.Location = new System.Drawing.Point(541, 108);
-            this.button5.Name = "button5";
-            this.button5.Size = new System.Drawing.Size(95, 23);
-            this.button5.TabIndex = 5;
-            this.button5.Text = "Ouvrir";
-            this.button5.UseVisualStyleBackColor = true;
-            this.button5.Click += new System.EventHandler(this.button5_Click);
+            this.buttonOuvrirConfigFile.Location = new System.Drawing.Point(541, 108);
+            this.buttonOuvrirConfigFile.Name = "buttonOuvrirConfigFile";
+            this.buttonOuvrirConfigFile.Size = new System.Drawing.Size(95, 23);
+            this.buttonOuvrirConfigFile.TabIndex = 5;
+            this.buttonOuvrirConfigFile.Text = "Ouvrir";
+            this.buttonOuvrirConfigFile.UseVisualStyleBackColor = true;
+            this.buttonOuvrirConfigFile.Click += new System.EventHandler(this.buttonOuvrirConfigFile_Click);
             // 
             // tabPage8
             // 
@@ -2035,8 +2035,8 @@ namespace LanteNo
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.ClientSize = new System.Drawing.Size(800, 578);
-            this.Controls.Add(this.button3);
-            this.Controls.Add(this.button2);
+            this.Controls.Add(this.buttonAnnuler);
+            this.Controls.Add(this.buttonEnregistrer);
             this.Controls.Add(this.tabControl1);
             this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle;
             this.MaximizeBox = false;
@@ -2119,8 +2119,8 @@ namespace LanteNo
         }
 
 
-        private System.Windows.Forms.Button button2;
-        private System.Windows.Forms.Button button3;
+        private System.Windows.Forms.Button buttonEnregistrer;
+        private System.Windows.Forms.Button buttonAnnuler;
         private ToolTip toolTipPattern;
         private ToolTip toolTipExtension;
         private ToolTip toolTipRenommageEtDeplacement;
@@ -2178,7 +2178,7 @@ namespace LanteNo
         private Label labelVideoDemo;
         private Label label15;
         private CheckBox checkBoxScrpitToExecute;
-        private Button button4;
+        private Button buttonParametrerScriptPostTeletran;
         private TextBox textBoxScriptPath;
         private CheckBox cbLancePostTeletrans;
         private Button buttonSelectScript;
@@ -2206,7 +2206,7 @@ namespace LanteNo
         private System.Windows.Forms.TextBox textBoxFolderToAdd;
         private System.Windows.Forms.Button buttonAddFolder;
         private System.Windows.Forms.DataGridView dataGridViewFolder;
-        private System.Windows.Forms.Button button1;
+        private System.Windows.Forms.Button buttonSelectFolderToAdd;
         private System.Windows.Forms.GroupBox groupBox1;
         private System.Windows.Forms.Button buttonSelectionDeplacement;
         private System.Windows.Forms.TextBox textboxDossierDeplacement;
@@ -2231,7 +2231,7 @@ namespace LanteNo
         private System.Windows.Forms.TabPage tabPage8;
         private System.Windows.Forms.TabPage tabPage9;
         private System.Windows.Forms.GroupBox groupBox9;
-        private Button button5;
+        private Button buttonOuvrirConfigFile;
         private System.Windows.Forms.Label label4;
         private System.Windows.Forms.Label label5;
         private System.Windows.Forms.TextBox txtCheminConfigFile;
@@ -2250,7 +2250,7 @@ namespace LanteNo
         private CheckBox cbJeudi_FacFourn;
         private CheckBox cbMercredi_FacFourn;
         private CheckBox cbMardi_FacFourn;
-        private ComboBox comboBox1;
+        private ComboBox comboBoxPeriodicite_FacFourn;
         private Label label20;
         private PictureBox pictureBox4;
         private RadioButton rbFichierConf_Multiple;
@@ -2274,7 +2274,7 @@ namespace LanteNo
         private Label lblLastRun_Tache_FacClient;
         private DateTimePicker dtPicker_Tache_FacClient;
         private Button btnShowTask_FacClient;
-        private Button button7;
+        private Button buttonInstallTaskFacClient;
         private Label label18;
         private CheckBox cbSamedi_FacClient;
         private CheckBox cbDimanche_FacClient;
@@ -2283,7 +2283,7 @@ namespace LanteNo
         private CheckBox cbJeudi_FacClient;
         private CheckBox cbMercredi_FacClient;
         private CheckBox cbMardi_FacClient;
-        private ComboBox comboBox2;
+        private ComboBox comboBoxPeriodicite_FacClient;
         private Label label21;
     }
 }

@@ -517,7 +517,7 @@ namespace LanteNo
             }
         }
 
-        private void button5_Click(object sender, EventArgs e)
+        private void buttonOuvrirConfigFile_Click(object sender, EventArgs e)
         {
             try
             {

@@ -75,7 +75,7 @@ namespace LanteNo.Tests
                 Field<RadioButton>(w, "radioButtonDeplacer").Checked = true;
                 Field<TextBox>(w, "textboxDossierDeplacement").Text = Path.Combine(dir, "missing");
                 using (AnswerDialogs(f => f.Close()))
-                    Field<Button>(w, "button2").PerformClick();
+                    Field<Button>(w, "buttonEnregistrer").PerformClick();
                 Assert.False(w.IsDisposed);
 
                 Field<RadioButton>(w, "radioButtonSuppression").Checked = true;
@@ -89,7 +89,7 @@ namespace LanteNo.Tests
                 Field<RadioButton>(w, "rbFichierConf_Public").Checked = true;
                 Field<RadioButton>(w, "rbFichierConf_Multiple").Checked = true;
 
-                Field<Button>(w, "button2").PerformClick();
+                Field<Button>(w, "buttonEnregistrer").PerformClick();
                 Assert.True(w.IsDisposed);
             }
 
