@@ -19,7 +19,7 @@ namespace LanteNo
             this.progressBarTranfer = new System.Windows.Forms.ProgressBar();
             this.labelProgressBar = new System.Windows.Forms.Label();
             this.pictureBox1 = new System.Windows.Forms.PictureBox();
-            this.buttonClose = new System.Windows.Forms.Button();
+            this.buttonSynchroniser = new System.Windows.Forms.Button();
             this.dataGridViewFilesToSync = new System.Windows.Forms.DataGridView();
             this.buttonCloseWin = new System.Windows.Forms.Button();
             ((System.ComponentModel.ISupportInitialize)(this.pictureBox1)).BeginInit();
@@ -56,15 +56,15 @@ namespace LanteNo
             this.pictureBox1.TabIndex = 2;
             this.pictureBox1.TabStop = false;
             // 
-            // buttonClose
+            // buttonSynchroniser
             // 
-            this.buttonClose.Location = new System.Drawing.Point(396, 246);
-            this.buttonClose.Name = "buttonClose";
-            this.buttonClose.Size = new System.Drawing.Size(120, 28);
-            this.buttonClose.TabIndex = 3;
-            this.buttonClose.Text = "Synchroniser";
-            this.buttonClose.UseVisualStyleBackColor = true;
-            this.buttonClose.Click += new System.EventHandler(this.buttonClose_Click);
+            this.buttonSynchroniser.Location = new System.Drawing.Point(396, 246);
+            this.buttonSynchroniser.Name = "buttonSynchroniser";
+            this.buttonSynchroniser.Size = new System.Drawing.Size(120, 28);
+            this.buttonSynchroniser.TabIndex = 3;
+            this.buttonSynchroniser.Text = "Synchroniser";
+            this.buttonSynchroniser.UseVisualStyleBackColor = true;
+            this.buttonSynchroniser.Click += new System.EventHandler(this.buttonSynchroniser_Click);
             // 
             // dataGridViewFilesToSync
             // 
@@ -106,7 +106,7 @@ namespace LanteNo
             this.ControlBox = false;
             this.Controls.Add(this.buttonCloseWin);
             this.Controls.Add(this.dataGridViewFilesToSync);
-            this.Controls.Add(this.buttonClose);
+            this.Controls.Add(this.buttonSynchroniser);
             this.Controls.Add(this.pictureBox1);
             this.Controls.Add(this.labelProgressBar);
             this.Controls.Add(this.progressBarTranfer);
@@ -125,7 +125,7 @@ namespace LanteNo
         private System.Windows.Forms.ProgressBar progressBarTranfer;
         private System.Windows.Forms.Label labelProgressBar;
         private System.Windows.Forms.PictureBox pictureBox1;
-        private System.Windows.Forms.Button buttonClose;
+        private System.Windows.Forms.Button buttonSynchroniser;
         private System.Windows.Forms.DataGridView dataGridViewFilesToSync;
         private System.Windows.Forms.Button buttonCloseWin;
     }

@@ -264,7 +264,7 @@ namespace LanteNo
         {
             buttonCloseWin.Visible = true;
             buttonCloseWin.Text = messageButton + " (" + nbSeconds.ToString() + ")";
-            buttonClose.Visible = false;
+            buttonSynchroniser.Visible = false;
 
             // Each call creates and starts a new timer. The constructor path and the
             // StartProcessing path each call this once per form instance.
@@ -297,9 +297,9 @@ namespace LanteNo
             timer.Enabled = true;
         }
 
-        private async void buttonClose_Click(object sender, EventArgs e)
+        private async void buttonSynchroniser_Click(object sender, EventArgs e)
         {
-            buttonClose.Visible = false;
+            buttonSynchroniser.Visible = false;
             buttonCloseWin.Visible = false;
             dataGridViewFilesToSync.Visible = false;
             await Task.Delay(300);
@@ -527,11 +527,11 @@ namespace LanteNo
         }
 
 
-        public static bool BackupFilesAfterTransfer(IEnumerable<string> filesToZip)
+        public static bool BackupFilesAfterTransfer(IEnumerable<string> filesTransferred)
         {
             try
             {
-                foreach (var file in filesToZip)
+                foreach (var file in filesTransferred)
                 {
                     var fileConverted = Encoding.UTF8.GetString(System.Text.Encoding.Default.GetBytes(file));
                     if (!File.Exists(fileConverted))
@@ -728,12 +728,12 @@ namespace LanteNo
                 return;
             }
 
-            var dtWIWSync = sender as DataGridView;
+            var grid = sender as DataGridView;
             if (e.ColumnIndex == 3)
             {
-                dtWIWSync.Cursor = Cursors.Hand;
-                dtWIWSync.ShowCellToolTips = true;
-                dtWIWSync.Rows[e.RowIndex].Cells[e.ColumnIndex].ToolTipText = "Supprimer de la liste";
+                grid.Cursor = Cursors.Hand;
+                grid.ShowCellToolTips = true;
+                grid.Rows[e.RowIndex].Cells[e.ColumnIndex].ToolTipText = "Supprimer de la liste";
             }
         }
     }
