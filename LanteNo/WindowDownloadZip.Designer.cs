@@ -67,7 +67,7 @@ namespace LanteNo
             this.buttonClose.TabIndex = 4;
             this.buttonClose.Text = "Ok";
             this.buttonClose.UseVisualStyleBackColor = true;
-            this.buttonClose.Click += new System.EventHandler(this.button1_Click);
+            this.buttonClose.Click += new System.EventHandler(this.buttonClose_Click);
             // 
             // WindowDownloadZip
             // 

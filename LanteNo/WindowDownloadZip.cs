@@ -230,7 +230,7 @@ namespace LanteNo
             }
         }
 
-        private void button1_Click(object sender, EventArgs e)
+        private void buttonClose_Click(object sender, EventArgs e)
         {
             Close();
         }
@@ -243,7 +243,7 @@ namespace LanteNo
                 {
                     try
                     {
-                        Process proc = System.Diagnostics.Process.Start(LanteNoLogger.MyLogger.PATH_LOG);
+                        System.Diagnostics.Process.Start(LanteNoLogger.MyLogger.PATH_LOG);
                     }
                     catch (System.Exception exc) { LanteNoLogger.MyLogger.Error(exc); }
                 }

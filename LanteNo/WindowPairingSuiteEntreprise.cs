@@ -20,7 +20,7 @@ namespace LanteNo
         private ProgressBar progressBarAppairage;
         private PictureBox pictureBox1;
         private Label labelAppairage;
-        private Button button1;
+        private Button buttonClose;
 
         /// <summary>
         /// Both arguments default to empty strings and are saved as given, along with a pairing
@@ -32,8 +32,8 @@ namespace LanteNo
             this.nbSeconds = 5;
             this.jsonInfo = new JObject();
 
-            this.button1.Text = "Fermer (" + nbSeconds.ToString() + ")";
-            this.button1.Visible = false;
+            this.buttonClose.Text = "Fermer (" + nbSeconds.ToString() + ")";
+            this.buttonClose.Visible = false;
 
             // This call returns at its first await, so the settings below are written before key
             // checking or encryption has finished.
@@ -79,7 +79,7 @@ namespace LanteNo
                 string osVersion = Environment.OSVersion.ToString();
                 string userName = Environment.UserName;
                 string machineName = Environment.MachineName;
-                string publicKey = RsaClientCertificateManager.ExportPublicKeyBase64();
+                string clientPublicKey = RsaClientCertificateManager.ExportPublicKeyBase64();
 
                 LanteNoLogger.MyLogger.Info("Encrypting data with AES..");
 
@@ -87,7 +87,7 @@ namespace LanteNo
                 byte[] encryptedVersion = AesManager.EncryptStringToBytes_AesManaged(osVersion, key);
                 byte[] encryptedUserName = AesManager.EncryptStringToBytes_AesManaged(userName, key);
                 byte[] encryptedMachineName = AesManager.EncryptStringToBytes_AesManaged(machineName, key);
-                byte[] encryptedPublicKey = AesManager.EncryptStringToBytes_AesManaged(publicKey, key);
+                byte[] encryptedPublicKey = AesManager.EncryptStringToBytes_AesManaged(clientPublicKey, key);
                 // The signature covers only the plain OS version string, not the other fields.
                 byte[] signature = RsaClientCertificateManager.GetSignature(osVersion);
             
@@ -111,7 +111,7 @@ namespace LanteNo
 
                 // jsonInfo is complete only from here; code reading it earlier may find some or all
                 // fields missing.
-                this.button1.Visible = true;
+                this.buttonClose.Visible = true;
                 this.timer = new Timer();
                 this.timer.Tick += new EventHandler(timerProcessor);
                 // Ticks once a second starting from nbSeconds = 5, so the button shows 4, 3, 2, 1 and
@@ -123,8 +123,8 @@ namespace LanteNo
             {
                 LanteNoLogger.MyLogger.Error(ex);
                 this.labelAppairage.Text = "Appairage impossible (voir le journal).";
-                this.button1.Text = "Fermer";
-                this.button1.Visible = true;
+                this.buttonClose.Text = "Fermer";
+                this.buttonClose.Visible = true;
             }
         }
 
@@ -163,11 +163,11 @@ namespace LanteNo
                 this.Close();
                 return;
             }
-            this.button1.Text = "Lancer appairage (" + this.nbSeconds.ToString() + ")";
+            this.buttonClose.Text = "Lancer appairage (" + this.nbSeconds.ToString() + ")";
             this.timer.Enabled = true;
         }
 
-        private void button1_Click(object sender, EventArgs e)
+        private void buttonClose_Click(object sender, EventArgs e)
         {
             this.timer?.Dispose();
             this.Close();
@@ -188,7 +188,7 @@ namespace LanteNo
             this.progressBarAppairage = new System.Windows.Forms.ProgressBar();
             this.pictureBox1 = new System.Windows.Forms.PictureBox();
             this.labelAppairage = new System.Windows.Forms.Label();
-            this.button1 = new System.Windows.Forms.Button();
+            this.buttonClose = new System.Windows.Forms.Button();
             ((System.ComponentModel.ISupportInitialize)(this.pictureBox1)).BeginInit();
             this.SuspendLayout();
             this.progressBarAppairage.Location = new System.Drawing.Point(187, 132);
@@ -211,18 +211,18 @@ namespace LanteNo
             this.labelAppairage.Size = new System.Drawing.Size(198, 17);
             this.labelAppairage.TabIndex = 2;
             this.labelAppairage.Text = "Création de certificats en cours...";
-            this.button1.Location = new System.Drawing.Point(300, 183);
-            this.button1.Name = "button1";
-            this.button1.Size = new System.Drawing.Size(155, 28);
-            this.button1.TabIndex = 3;
-            this.button1.Text = "Lancer appairage";
-            this.button1.UseVisualStyleBackColor = true;
-            this.button1.Click += new System.EventHandler(this.button1_Click);
+            this.buttonClose.Location = new System.Drawing.Point(300, 183);
+            this.buttonClose.Name = "buttonClose";
+            this.buttonClose.Size = new System.Drawing.Size(155, 28);
+            this.buttonClose.TabIndex = 3;
+            this.buttonClose.Text = "Lancer appairage";
+            this.buttonClose.UseVisualStyleBackColor = true;
+            this.buttonClose.Click += new System.EventHandler(this.buttonClose_Click);
             this.AutoScaleDimensions = new System.Drawing.SizeF(7F, 15F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
             this.ClientSize = new System.Drawing.Size(467, 221);
             this.ControlBox = false;
-            this.Controls.Add(this.button1);
+            this.Controls.Add(this.buttonClose);
             this.Controls.Add(this.labelAppairage);
             this.Controls.Add(this.pictureBox1);
             this.Controls.Add(this.progressBarAppairage);
