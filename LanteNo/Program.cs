@@ -191,11 +191,11 @@ namespace LanteNo
             try
             {
                 MyLogger.Info("Killing processes...");
-                var process_curent_id = Process.GetCurrentProcess().Id;
+                var currentProcessId = Process.GetCurrentProcess().Id;
                 var processes = Process.GetProcesses().Where(pr => pr.ProcessName == "LanteNo");
                 foreach (Process process in processes)
                 {
-                    if (process.Id != process_curent_id)
+                    if (process.Id != currentProcessId)
                     {
                         MyLogger.Info("Killing process " + process.Id + "...");
                         process.Kill();
@@ -263,9 +263,9 @@ namespace LanteNo
 
                 case "settings":
 
-                    WindowParametrage window2 = new WindowParametrage();
-                    window2.Load += (sender, e) => (sender as WindowParametrage).Visible = true;
-                    Application.Run(window2);
+                    WindowParametrage windowParametrage = new WindowParametrage();
+                    windowParametrage.Load += (sender, e) => (sender as WindowParametrage).Visible = true;
+                    Application.Run(windowParametrage);
                     int newFilesCount = Utils.GetNewFilesToSend(GlobalSettings.folders);
                     ShowNotifWindowFileToSend(newFilesCount);
                     return newFilesCount.ToString();
@@ -316,14 +316,14 @@ namespace LanteNo
                     }
                     int newFactClientFilesCount = Utils.GetNewFilesToSend(LanteNoDll.GlobalSettings.foldersFacClient);
                     MyLogger.Info($"{newFactClientFilesCount} factures found");
-                    ShowNotifWindowFactureToSend((newFactClientFilesCount));
+                    ShowNotifWindowFactureToSend(newFactClientFilesCount);
                     return newFactClientFilesCount.ToString();
 
                 case "save_zip":
                     string zip = data is not null && data["zip"] is not null ? data["zip"].Value<string>() ?? "" : "";
-                    WindowDownloadZip window3 = new WindowDownloadZip(zip);
-                    window3.Load += (sender, e) => (sender as WindowDownloadZip).Visible = true;
-                    Application.Run(window3);
+                    WindowDownloadZip windowDownloadZip = new WindowDownloadZip(zip);
+                    windowDownloadZip.Load += (sender, e) => (sender as WindowDownloadZip).Visible = true;
+                    Application.Run(windowDownloadZip);
                     return "OK";
 
                 case "zip_files":
@@ -332,26 +332,26 @@ namespace LanteNo
                     if (GlobalSettings.folders.Count == 0)
                         return "NO_FOLDER_TO_SCAN";
 
-                    WindowFilesTransfer window4 = new WindowFilesTransfer(GlobalSettings.folders);
-                    window4.Load += (sender, e) => (sender as WindowFilesTransfer).Visible = true;
-                    Application.Run(window4);
-                    return window4.resultZipping;
+                    WindowFilesTransfer windowFilesTransfer = new WindowFilesTransfer(GlobalSettings.folders);
+                    windowFilesTransfer.Load += (sender, e) => (sender as WindowFilesTransfer).Visible = true;
+                    Application.Run(windowFilesTransfer);
+                    return windowFilesTransfer.resultZipping;
 
                 case "zip_facture_fourn":
                     if (GlobalSettings.foldersFacFourn.Count == 0)
                         return "NO_FOLDER_TO_SCAN";
-                    WindowFilesTransfer window5 = new WindowFilesTransfer(GlobalSettings.foldersFacFourn);
-                    window5.Load += (sender, e) => (sender as WindowFilesTransfer).Visible = true;
-                    Application.Run(window5);
-                    return window5.resultZipping;
+                    WindowFilesTransfer windowFacturesFourn = new WindowFilesTransfer(GlobalSettings.foldersFacFourn);
+                    windowFacturesFourn.Load += (sender, e) => (sender as WindowFilesTransfer).Visible = true;
+                    Application.Run(windowFacturesFourn);
+                    return windowFacturesFourn.resultZipping;
 
                 case "zip_facture_client":
                     if (GlobalSettings.foldersFacClient.Count == 0)
                         return "NO_FOLDER_TO_SCAN";
-                    WindowFilesTransfer window6 = new WindowFilesTransfer(GlobalSettings.foldersFacClient);
-                    window6.Load += (sender, e) => (sender as WindowFilesTransfer).Visible = true;
-                    Application.Run(window6);
-                    return window6.resultZipping;
+                    WindowFilesTransfer windowFacturesClient = new WindowFilesTransfer(GlobalSettings.foldersFacClient);
+                    windowFacturesClient.Load += (sender, e) => (sender as WindowFilesTransfer).Visible = true;
+                    Application.Run(windowFacturesClient);
+                    return windowFacturesClient.resultZipping;
 
                 case "new_files":
                     if (GlobalSettings.folders.Count == 0)
@@ -422,9 +422,9 @@ namespace LanteNo
                 case "help":
 
                 case "log":
-                    WindowHelp window7 = new WindowHelp();
-                    window7.Load += (sender, e) => (sender as WindowHelp).Visible = true;
-                    Application.Run(window7);
+                    WindowHelp windowHelp = new WindowHelp();
+                    windowHelp.Load += (sender, e) => (sender as WindowHelp).Visible = true;
+                    Application.Run(windowHelp);
                     return "OK";
 
                 case "exit":
@@ -747,12 +747,11 @@ namespace LanteNo
                 bool atLeastOneFileInDico = false;
                 for (int i = 0; i < nomsFichiers.Count; i++)
                 {
-                    String nomFichier = (String) nomsFichiers.ElementAt(i);
+                    String nomFichier = nomsFichiers.ElementAt(i);
                     if (DicoNomFichierCheminsFichiers.ContainsKey(nomFichier))
                     {
                         atLeastOneFileInDico = true;
-                        List<String> cheminsFichiersTmp = DicoNomFichierCheminsFichiers[nomFichier];
-                        cheminsFichiers.AddRange(cheminsFichiersTmp);
+                        cheminsFichiers.AddRange(DicoNomFichierCheminsFichiers[nomFichier]);
                     }
                     else
                         cheminsFichiers.Add(nomFichier);
