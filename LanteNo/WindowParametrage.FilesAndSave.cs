@@ -449,8 +449,7 @@ namespace LanteNo
                 dialog.Filter = "BATCH Files (*.bat)|*.bat|SHELL Files (*.sh)|*.sh|Power Shell Files (*.ps1)|*.ps1|VB Files (*.vbs)|*.vbs";
 
                 if (dialog.ShowDialog() == DialogResult.OK) {
-                    string fileName = dialog.FileName;
-                    this.textBoxScriptPath.Text = fileName;
+                    this.textBoxScriptPath.Text = dialog.FileName;
                 }
             }
         }
@@ -539,8 +538,8 @@ namespace LanteNo
             string input = e.FormattedValue as string;
 
             DataGridViewColumn column = dataGridViewFolder.Columns[e.ColumnIndex];
-            string heading = column.HeaderText as string;
-            string columnName = column.Name as string;
+            string heading = column.HeaderText;
+            string columnName = column.Name;
 
             string msg = "";
                        
@@ -598,8 +597,8 @@ namespace LanteNo
         private void dataGridViewExtension_CellValidating(object sender, DataGridViewCellValidatingEventArgs e)
         {
             DataGridViewColumn column = dataGridViewExtension.Columns[e.ColumnIndex];
-            string heading = column.HeaderText as string;
-            string columnName = column.Name as string;
+            string heading = column.HeaderText;
+            string columnName = column.Name;
             string msg = "";
 
             if (columnName.ToUpper().Equals("EXTENSION"))
