@@ -376,11 +376,11 @@ namespace LanteNo
         {
             // Validation depends on the column Name, compared without regard to case, not on its
             // position. Renaming the PATH or PATTERN columns turns these checks off.
-            string headerText = this.dataGridView_FacFourn_Folders.Columns[e.ColumnIndex].Name;
+            string columnName = this.dataGridView_FacFourn_Folders.Columns[e.ColumnIndex].Name;
             string errorMsg = "";
 
             // Verif du chemin du repertoire
-            if (headerText.ToUpper().Equals("PATH"))
+            if (columnName.ToUpper().Equals("PATH"))
             {
                 // Setting Cancel keeps focus in the cell until the user enters an existing
                 // directory.
@@ -392,7 +392,7 @@ namespace LanteNo
                     e.Cancel = true;
                 }
             }
-            else if (headerText.ToUpper().Equals("PATTERN"))
+            else if (columnName.ToUpper().Equals("PATTERN"))
             {
                 // An empty pattern is accepted. A non-empty pattern must match regexFilePattern.
                 if(!string.IsNullOrEmpty(e.FormattedValue.ToString()) && !this.regexFilePattern.IsMatch(e.FormattedValue.ToString()))
