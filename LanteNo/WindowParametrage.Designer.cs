@@ -79,7 +79,7 @@ namespace LanteNo
         private void InitializeComponent()
         {
             this.components = new System.ComponentModel.Container();
-            this.tabControl1 = new System.Windows.Forms.TabControl();
+            this.tabControlParametrage = new System.Windows.Forms.TabControl();
             this.buttonEnregistrer = new System.Windows.Forms.Button();
             this.buttonAnnuler = new System.Windows.Forms.Button();
             this.tabPage1 = new System.Windows.Forms.TabPage();
@@ -173,7 +173,7 @@ namespace LanteNo
             this.pictureBox2 = new System.Windows.Forms.PictureBox();
             this.labelCreationTaskRetour = new System.Windows.Forms.Label();
             this.infoLastRunTaskRetour = new System.Windows.Forms.Label();
-            this.tabControl2 = new System.Windows.Forms.TabControl();
+            this.tabControlFactures = new System.Windows.Forms.TabControl();
             this.tabPage7 = new System.Windows.Forms.TabPage();
             this.groupBoxFacFourn = new System.Windows.Forms.GroupBox();
             this.tb_FacFourn_FolderPath = new System.Windows.Forms.TextBox();
@@ -245,7 +245,7 @@ namespace LanteNo
             this.toolTipPattern = new System.Windows.Forms.ToolTip(this.components);
             this.toolTipExtension = new System.Windows.Forms.ToolTip(this.components);
             this.toolTipRenommageEtDeplacement = new System.Windows.Forms.ToolTip(this.components);
-            this.tabControl1.SuspendLayout();
+            this.tabControlParametrage.SuspendLayout();
             this.tabPage1.SuspendLayout();
             this.tabPage2.SuspendLayout();
             this.tabPage3.SuspendLayout();
@@ -264,7 +264,7 @@ namespace LanteNo
             this.panelFichiersAllee.SuspendLayout();
             this.groupBox6.SuspendLayout();
             this.panelFichiersRetour.SuspendLayout();
-            this.tabControl2.SuspendLayout();
+            this.tabControlFactures.SuspendLayout();
             this.tabPage7.SuspendLayout();
             this.groupBoxFacFourn.SuspendLayout();
             this.groupBox10.SuspendLayout();
@@ -289,20 +289,20 @@ namespace LanteNo
             ((System.ComponentModel.ISupportInitialize)(this.pictureBox5)).BeginInit();
             this.SuspendLayout();
             // 
-            // tabControl1
+            // tabControlParametrage
             // 
-            this.tabControl1.Controls.Add(this.tabPage1);
-            this.tabControl1.Controls.Add(this.tabPage2);
-            this.tabControl1.Controls.Add(this.tabPage3);
-            this.tabControl1.Controls.Add(this.tabPage4);
-            this.tabControl1.Controls.Add(this.tabPage5);
-            this.tabControl1.Controls.Add(this.tabPage6);
-            this.tabControl1.Controls.Add(this.tabPage9);
-            this.tabControl1.Location = new System.Drawing.Point(12, 12);
-            this.tabControl1.Name = "tabControl1";
-            this.tabControl1.Size = new System.Drawing.Size(776, 520);
-            this.tabControl1.TabIndex = 0;
-            this.tabControl1.SelectedIndexChanged += new System.EventHandler(this.tabControl1_SelectedIndexChanged);
+            this.tabControlParametrage.Controls.Add(this.tabPage1);
+            this.tabControlParametrage.Controls.Add(this.tabPage2);
+            this.tabControlParametrage.Controls.Add(this.tabPage3);
+            this.tabControlParametrage.Controls.Add(this.tabPage4);
+            this.tabControlParametrage.Controls.Add(this.tabPage5);
+            this.tabControlParametrage.Controls.Add(this.tabPage6);
+            this.tabControlParametrage.Controls.Add(this.tabPage9);
+            this.tabControlParametrage.Location = new System.Drawing.Point(12, 12);
+            this.tabControlParametrage.Name = "tabControlParametrage";
+            this.tabControlParametrage.Size = new System.Drawing.Size(776, 520);
+            this.tabControlParametrage.TabIndex = 0;
+            this.tabControlParametrage.SelectedIndexChanged += new System.EventHandler(this.tabControlParametrage_SelectedIndexChanged);
             // 
             // buttonEnregistrer
             // 
@@ -385,7 +385,7 @@ namespace LanteNo
             // 
             // tabPage6
             // 
-            this.tabPage6.Controls.Add(this.tabControl2);
+            this.tabPage6.Controls.Add(this.tabControlFactures);
             this.tabPage6.Location = new System.Drawing.Point(4, 22);
             this.tabPage6.Name = "tabPage6";
             this.tabPage6.Padding = new System.Windows.Forms.Padding(3);
@@ -1291,13 +1291,13 @@ namespace LanteNo
             this.infoLastRunTaskRetour.Text = "Dernière exécution : -";
             this.infoLastRunTaskRetour.Visible = false;
             // 
-            // tabControl2
+            // tabControlFactures
             // 
-            this.tabControl2.Controls.Add(this.tabPage7);
-            this.tabControl2.Controls.Add(this.tabPage10);
-            this.tabControl2.Dock = System.Windows.Forms.DockStyle.Fill;
-            this.tabControl2.Name = "tabControl2";
-            this.tabControl2.TabIndex = 0;
+            this.tabControlFactures.Controls.Add(this.tabPage7);
+            this.tabControlFactures.Controls.Add(this.tabPage10);
+            this.tabControlFactures.Dock = System.Windows.Forms.DockStyle.Fill;
+            this.tabControlFactures.Name = "tabControlFactures";
+            this.tabControlFactures.TabIndex = 0;
             // 
             // tabPage7
             // 
@@ -2037,7 +2037,7 @@ namespace LanteNo
             this.ClientSize = new System.Drawing.Size(800, 578);
             this.Controls.Add(this.buttonAnnuler);
             this.Controls.Add(this.buttonEnregistrer);
-            this.Controls.Add(this.tabControl1);
+            this.Controls.Add(this.tabControlParametrage);
             this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle;
             this.MaximizeBox = false;
             this.Name = "WindowParametrage";
@@ -2077,7 +2077,7 @@ namespace LanteNo
             this.groupBoxFacFourn.PerformLayout();
             this.tabPage7.ResumeLayout(false);
             this.tabPage7.PerformLayout();
-            this.tabControl2.ResumeLayout(false);
+            this.tabControlFactures.ResumeLayout(false);
             this.panelFichiersRetour.ResumeLayout(false);
             this.panelFichiersRetour.PerformLayout();
             this.groupBox6.ResumeLayout(false);
@@ -2114,7 +2114,7 @@ namespace LanteNo
             this.tabPage2.PerformLayout();
             this.tabPage1.ResumeLayout(false);
             this.tabPage1.PerformLayout();
-            this.tabControl1.ResumeLayout(false);
+            this.tabControlParametrage.ResumeLayout(false);
             this.ResumeLayout(false);
         }
 
@@ -2213,9 +2213,9 @@ namespace LanteNo
         private System.Windows.Forms.RadioButton radioButtonDeplacer;
         private System.Windows.Forms.RadioButton radioButtonDateBak;
         private System.Windows.Forms.RadioButton radioButtonSuppression;
-        private TabControl tabControl1;
+        private TabControl tabControlParametrage;
         private TabPage tabPage6;
-        private TabControl tabControl2;
+        private TabControl tabControlFactures;
         private TabPage tabPage7;
         private GroupBox groupBox10;
         private Button btn_FacFourn_ParcourirDeplace;

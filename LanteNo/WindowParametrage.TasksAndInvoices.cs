@@ -215,7 +215,7 @@ namespace LanteNo
         }
 
         // onglet de sélection
-        private void tabControl1_SelectedIndexChanged(object sender, EventArgs e)
+        private void tabControlParametrage_SelectedIndexChanged(object sender, EventArgs e)
         {
             int indexTab = (sender as TabControl).SelectedIndex;
 

@@ -86,12 +86,12 @@ namespace LanteNo
 
             // Tab titles are set by index while all six pages still exist, so this must run before
             // the scheduler and pairing pages are removed below.
-            tabControl1.TabPages[0].Text = "Fichiers sens aller";
-            tabControl1.TabPages[1].Text = "Options avancées";
-            tabControl1.TabPages[2].Text = "Fichiers sens retour";
-            tabControl1.TabPages[3].Text = "Détails appairage";
-            tabControl1.TabPages[4].Text = "Tâches planifiées";
-            tabControl1.TabPages[5].Text = "Facture";
+            tabControlParametrage.TabPages[0].Text = "Fichiers sens aller";
+            tabControlParametrage.TabPages[1].Text = "Options avancées";
+            tabControlParametrage.TabPages[2].Text = "Fichiers sens retour";
+            tabControlParametrage.TabPages[3].Text = "Détails appairage";
+            tabControlParametrage.TabPages[4].Text = "Tâches planifiées";
+            tabControlParametrage.TabPages[5].Text = "Facture";
 
             // Définir "quotidiennement" par défaut
             comboBoxPeriodicite.SelectedIndex = 1;
@@ -100,8 +100,8 @@ namespace LanteNo
             // down by one after a removal.
             if (!GlobalSettings.showServiceInstaller)
             {
-                tabControl1.TabPages.RemoveAt(4);
-                tabControl1.TabPages.RemoveAt(3);
+                tabControlParametrage.TabPages.RemoveAt(4);
+                tabControlParametrage.TabPages.RemoveAt(3);
             }
 
             // LES EXTENSIONS SERONT EXCLUES

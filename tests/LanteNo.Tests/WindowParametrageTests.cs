@@ -80,7 +80,7 @@ namespace LanteNo.Tests
 
                 Field<RadioButton>(w, "radioButtonSuppression").Checked = true;
 
-                Field<TabControl>(w, "tabControl1").SelectedIndex = 1;
+                Field<TabControl>(w, "tabControlParametrage").SelectedIndex = 1;
                 Field<CheckBox>(w, "checkBoxExtension").Checked = true;
                 Field<TextBox>(w, "textBoxExtToAdd").Text = ".log";
                 Field<Button>(w, "buttonAddExt").PerformClick();
