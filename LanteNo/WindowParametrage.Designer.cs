@@ -14,10 +14,10 @@ namespace LanteNo
         protected override void OnClosed(System.EventArgs e)
         {
             // Synchronise toutes les information du datagridview avec la liste de folders !
-            foreach (DataRow x in tableFoldersAller.Rows)
+            foreach (DataRow row in tableFoldersAller.Rows)
             {
 
-                folders.Add(new LanteNoDll.Models.InfoFolder((string)x[0], (string)x[1], (int)x[2], "*.*"));
+                folders.Add(new LanteNoDll.Models.InfoFolder((string)row[0], (string)row[1], (int)row[2], "*.*"));
             }
             base.OnClosed(e);
 
