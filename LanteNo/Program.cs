@@ -357,9 +357,9 @@ namespace LanteNo
                     if (GlobalSettings.folders.Count == 0)
                         return "NO_FOLDER_TO_SCAN";
 
-                    int newFilesCount2 = Utils.GetNewFilesToSend(GlobalSettings.folders);
-                    ShowNotifWindowFileToSend(newFilesCount2);
-                    return newFilesCount2.ToString();
+                    int newFilesToSendCount = Utils.GetNewFilesToSend(GlobalSettings.folders);
+                    ShowNotifWindowFileToSend(newFilesToSendCount);
+                    return newFilesToSendCount.ToString();
 
                 case "restorebak":
                     
